@@ -1,0 +1,3 @@
+Public Class updateForm
+
+End Class

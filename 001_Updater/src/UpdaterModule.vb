@@ -1,0 +1,5 @@
+Module UpdaterModule
+
+    Public VAR_ERROR_HANDLER As New BasicClasses.clsErrorHandler
+
+End Module

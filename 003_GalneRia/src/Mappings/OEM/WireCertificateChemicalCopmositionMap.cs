@@ -1,0 +1,28 @@
+using FluentNHibernate.Mapping;
+using GalneRia.Entities.OEM;
+
+namespace GalneRia.Mappings.OEM
+{
+    /// <summary>
+    /// Maps one element entry on a wire certificate. Table, sequence and class names keep the
+    /// "Copmosition" spelling used by the database objects.
+    /// </summary>
+    class WireCertificateChemicalCopmositionMap : ClassMap<WireCertificateChemicalComposition>
+    {
+        public WireCertificateChemicalCopmositionMap()
+        {
+            Schema("oem");
+            Table("wire_certificate_chemical_copmosition");
+
+            Id(x => x.Id)
+                .GeneratedBy
+                .Native("wire_certificate_chemical_copmosition_id_seq");
+
+            Map(x => x.ElementName).Column("element_name");
+            Map(x => x.ElementAmount).Column("element_amount");
+
+            // The explicit column must match the column name used by the database table.
+            References(x => x.WireCertificate).Column("wire_certificate_id");
+        }
+    }
+}

@@ -1,0 +1,18 @@
+using System;
+using FluentValidation;
+using Microsoft.Practices.ServiceLocation;
+
+namespace GalneRia.Validation
+{
+    public class ValidatorFactory : ValidatorFactoryBase
+    {
+        /// <summary>
+        /// Resolves validators through the service locator. Returns null when the resolved object
+        /// is not an IValidator.
+        /// </summary>
+        public override IValidator CreateInstance(Type validatorType)
+        {
+            return ServiceLocator.Current.GetInstance(validatorType) as IValidator;
+        }
+    }
+}

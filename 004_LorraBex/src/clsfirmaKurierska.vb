@@ -1,0 +1,166 @@
+Imports BasicClasses
+
+''' <summary>
+''' Courier firm record. Queries 1 to 5 of "cls_firma_kurierska" load, insert, update, delete and
+''' list firms.
+''' </summary>
+Public Class clsFirmaKurierska
+
+    ''' <summary>
+    ''' Id firmy kurierskiej
+    ''' </summary>
+
+    Private mvarId As Integer
+    Public Property Id() As Integer
+        Get
+            Return mvarId
+        End Get
+        Set(Value As Integer)
+            mvarId = Value
+        End Set
+    End Property
+
+
+    ''' <summary>
+	''' Nazwa firmy kurierskiej
+	''' </summary>
+
+    Private mvarNazwa As String
+	Public Property Nazwa() As String
+		Get
+			Return mvarNazwa
+		End Get
+		Set(Value As String)
+			mvarNazwa = Value
+		End Set
+	End Property
+
+	''' <summary>
+	''' Id -1 marks a firm not yet stored, so Save runs the insert.
+	''' </summary>
+	Public Sub New()
+        mvarId = -1
+        mvarNazwa = ""
+	End Sub
+
+    Public Sub New(ByVal Id As Integer, ByVal Nazwa As String)
+        mvarId = Id
+        mvarNazwa = Nazwa
+    End Sub
+
+    ''' <summary>
+    ''' Loads the name for ID. If the connection is closed or no row matches, Id keeps ID and Nazwa
+    ''' stays Nothing.
+    ''' </summary>
+    Public Sub New(ByVal ID As Integer, ByVal lvarDbHolder As clsDataBase, ByRef ErrorHandler As clsErrorHandler)
+
+        mvarId = ID
+
+        Dim ldtr As Odbc.OdbcDataReader = Nothing
+
+        If lvarDbHolder.IsOpen Then
+
+            Dim lvarSQLRunner As New clsSqlRunner(lvarDbHolder, "queries_oem", "cls_firma_kurierska", 1, ErrorHandler)
+
+            With lvarSQLRunner
+                .AddParameter("p_id_firma_kurierska", mvarId)
+                ldtr = .ExecuteQuery
+            End With
+
+            If ldtr.HasRows Then
+
+                ' If several rows come back, the last one wins.
+                Do While ldtr.Read()
+
+                    mvarNazwa = IIf(IsDBNull(ldtr.Item("nazwa")), "", ldtr.Item("nazwa"))
+
+                Loop
+            End If
+        End If
+
+    End Sub
+
+
+    Public Sub Save(ByVal lvarDBHolder As clsDataBase, ByRef ErrorHandler As clsErrorHandler)
+        Dim ldtr As Odbc.OdbcDataReader = Nothing
+
+        ' With a closed connection Save does nothing and raises no error.
+        If lvarDBHolder.IsOpen Then
+
+            If mvarId = -1 Then
+                Dim lvarSQLRunner As New clsSqlRunner(lvarDBHolder, "queries_oem", "cls_firma_kurierska", 2, ErrorHandler)
+
+                With lvarSQLRunner
+                    .AddParameter("p_nazwa", mvarNazwa)
+                    ldtr = .ExecuteQuery
+
+                End With
+
+                ' Id comes from the returned "id" column. If no row comes back, Id stays -1 and
+                ' the next Save inserts again.
+                If ldtr.HasRows Then
+                    Do While ldtr.Read()
+                        mvarId = ldtr.Item("id")
+                    Loop
+                End If
+
+            Else
+                'UPDATE
+                Dim lvarSQLRunner As New clsSqlRunner(lvarDBHolder, "queries_oem", "cls_firma_kurierska", 3, ErrorHandler)
+
+                With lvarSQLRunner
+
+                    .AddParameter("p_id_firma_kurierska", mvarId)
+                    .AddParameter("p_nazwa", mvarNazwa)
+
+                    ldtr = .ExecuteQuery
+
+                End With
+            End If
+        End If
+    End Sub
+
+    Public Sub Delete(ByVal lvarDbHolder As clsDataBase, ByRef ErrorHandler As clsErrorHandler)
+
+        Dim ldtr As Odbc.OdbcDataReader = Nothing
+
+        If lvarDbHolder.IsOpen Then
+
+            Dim lvarSqlRunner As New clsSqlRunner(lvarDbHolder, "queries_oem", "cls_firma_kurierska", 4, ErrorHandler)
+
+            With lvarSqlRunner
+                .AddParameter("p_id_firma_kurierska", mvarId)
+                ldtr = .ExecuteQuery
+            End With
+        End If
+    End Sub
+
+
+    ''' <summary>
+    ''' Returns Nothing, not an empty table, when the connection is closed or no firm exists, so
+    ''' callers must check for it.
+    ''' </summary>
+    Public Shared Function PobierzWszystkieFirmy(ByVal lvarDbHolder As clsDataBase, ByRef ErrorHandler As clsErrorHandler) As DataTable
+        Dim ldtr As Odbc.OdbcDataReader = Nothing
+
+        If lvarDbHolder.IsOpen Then
+
+            Dim lvarSqlRunner As New clsSqlRunner(lvarDbHolder, "queries_oem", "cls_firma_kurierska", 5, ErrorHandler)
+
+            With lvarSqlRunner
+                ldtr = .ExecuteQuery
+            End With
+            If ldtr.HasRows Then
+                Dim ld As New DataTable
+                ld.Load(ldtr)
+                Return ld
+            End If
+        End If
+        Return Nothing
+    End Function
+
+
+    Public Overrides Function ToString() As String
+        Return mvarNazwa
+    End Function
+End Class
