@@ -32,7 +32,7 @@ namespace GalneRia.Entities
 
         public virtual ValidationResult Validate()
         {
-            return Validator.Validate(this);
+            return Validator.Validate(new ValidationContext<object>(this));
         }
 
         public virtual string Error

@@ -1,6 +1,6 @@
 using System;
 using FluentValidation;
-using Microsoft.Practices.ServiceLocation;
+using CommonServiceLocator;
 
 namespace GalneRia.Validation
 {

@@ -1,7 +1,5 @@
 using System.Collections.Generic;
-using FluentValidation.Attributes;
 using GalneRia.Entities.Interfaces;
-using GalneRia.Entities.SupplyOrders.Validation;
 
 namespace GalneRia.Entities.SupplyOrders
 {

@@ -1,8 +1,6 @@
 using System.Collections.Generic;
 using FluentValidation;
-using FluentValidation.Attributes;
 using GalneRia.Entities.OEM;
-using GalneRia.Entities.SupplyOrders.Validation;
 
 namespace GalneRia.Entities.SupplyOrders
 {

@@ -21,7 +21,7 @@ namespace GalneRia.Validation.General
         {
             // The edited item is recognised through Equals, so it is not reported as clashing with
             // itself.
-            T editedItem = context.Instance as T;
+            T editedItem = context.InstanceToValidate as T;
             string newValue = context.PropertyValue as string;
             PropertyInfo property = typeof (T).GetProperty(context.PropertyName);
 

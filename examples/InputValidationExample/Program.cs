@@ -1,0 +1,9 @@
+namespace InputValidationExample
+{
+    internal static class Program
+    {
+        private static void Main(string[] args)
+        {
+        }
+    }
+}
