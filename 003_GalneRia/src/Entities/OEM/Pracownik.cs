@@ -10,8 +10,8 @@ namespace GalneRia.Entities.OEM
     public class Pracownik : IdEntity, UserAccountEntity
     {
         /// <summary>
-        /// Uprawnienia keys permissions by Uprawienie.Id and Role keys the same objects by function
-        /// name; both setters keep the two maps built from the same entries.
+        /// Uprawnienia keys permissions by Funkcja.Id (the mapped funkcja_id) and Role keys the same
+        /// objects by function name; both setters keep the two maps built from the same entries.
         /// </summary>
         private IDictionary<int, Uprawienie> _uprawnienia;
         private IDictionary<string, Uprawienie> _role;
@@ -53,9 +53,9 @@ namespace GalneRia.Entities.OEM
             }
             set
             {
-                // Re-keys the incoming map by permission Id; a repeated Id throws and a null value
+                // Re-keys the incoming map by function Id; a repeated Id throws and a null value
                 // throws before anything is assigned.
-                Uprawnienia = value.ToDictionary(x => x.Value.Id, x => x.Value);
+                Uprawnienia = value.ToDictionary(x => x.Value.Funkcja.Id, x => x.Value);
                 _role = value;
             } 
         }

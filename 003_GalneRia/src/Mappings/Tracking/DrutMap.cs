@@ -25,9 +25,9 @@ namespace GalneRia.Mappings.Tracking
             References(x => x.Pakowanie);
             References(x => x.Opcja);
 
-            // No KeyColumn is set, so the key column comes from convention; inverse with no
-            // cascade, so this collection never writes or saves anything.
-            HasMany(x => x.Rodzice).Inverse();
+            // Keyed by drut_id, the links whose Drut is this one; inverse with no cascade, so
+            // this collection never writes or saves anything.
+            HasMany(x => x.Rodzice).KeyColumn("drut_id").Inverse();
             // Inverse, so Kontrola.Drut sets the key; Cascade.All saves and deletes inspections
             // with this Drut but leaves removed ones in place.
             HasMany(x => x.Kontrola).Inverse().Cascade.All();

@@ -31,8 +31,8 @@ namespace GalneRia.Specification.LocksSpecifications
             {
                 // A lock on the same record number in another table does not match, because record
                 // numbers are only unique within a table.
-                return p => p.TableName.Equals(TableName) &&
-                            p.RecordLocked.Equals(RecordLocked);
+                return p => p.TableName == TableName &&
+                            p.RecordLocked == RecordLocked;
             }
         }
     }
