@@ -90,7 +90,7 @@ Public Class clsTrOpcje
                     Loop
                 End If
             Else
-                RunerQuery = New BasicClasses.clsSqlRunner(lvarDBHolder, "queries_tracking", "cls_opcje", 3, ErrorHandler)
+                RunerQuery = New BasicClasses.clsSqlRunner(lvarDBHolder, "queries_tracking", "cls_opcja", 3, ErrorHandler)
                 With RunerQuery
                     .AddParameter("p_id_opcje", CStr(mvarId))
                     .AddParameter("p_nazwa", mvarNazwa)
