@@ -8,57 +8,38 @@
 -- the counter starts again at 1 and 'rok' becomes the current year. The rows are locked for the
 -- call, so concurrent calls never give the same number.
 
-CREATE FUNCTION oem.pobierz_numer_oferty() RETURNS text
+-- Both take the next number through oem.nastepny_numer(settings table, prefix).
+CREATE FUNCTION oem.nastepny_numer(p_ustawienia regclass, p_prefiks text) RETURNS text
 LANGUAGE plpgsql AS $$
 DECLARE
     v_biezacy_rok integer := extract(year FROM current_date)::integer;
     v_rok integer;
     v_licznik integer;
 BEGIN
-    SELECT wartosc INTO v_rok FROM oem.numer_oferty_ustawienia WHERE nazwa = 'rok' FOR UPDATE;
-    SELECT wartosc INTO v_licznik FROM oem.numer_oferty_ustawienia WHERE nazwa = 'licznik' FOR UPDATE;
+    EXECUTE format('SELECT wartosc FROM %s WHERE nazwa = ''rok'' FOR UPDATE', p_ustawienia) INTO v_rok;
+    EXECUTE format('SELECT wartosc FROM %s WHERE nazwa = ''licznik'' FOR UPDATE', p_ustawienia) INTO v_licznik;
     IF v_rok IS NULL OR v_licznik IS NULL THEN
-        RAISE EXCEPTION 'oem.numer_oferty_ustawienia lacks the rows ''rok'' and ''licznik''';
+        RAISE EXCEPTION '% lacks the rows ''rok'' and ''licznik''', p_ustawienia;
     END IF;
 
     IF v_rok < v_biezacy_rok THEN
-        UPDATE oem.numer_oferty_ustawienia SET wartosc = v_biezacy_rok WHERE nazwa = 'rok';
+        EXECUTE format('UPDATE %s SET wartosc = $1 WHERE nazwa = ''rok''', p_ustawienia) USING v_biezacy_rok;
         v_rok := v_biezacy_rok;
         v_licznik := 0;
     END IF;
 
     v_licznik := v_licznik + 1;
-    UPDATE oem.numer_oferty_ustawienia SET wartosc = v_licznik WHERE nazwa = 'licznik';
+    EXECUTE format('UPDATE %s SET wartosc = $1 WHERE nazwa = ''licznik''', p_ustawienia) USING v_licznik;
 
-    RETURN 'OF/' || v_licznik || '/' || v_rok;
+    RETURN p_prefiks || '/' || v_licznik || '/' || v_rok;
 END;
 $$;
+
+CREATE FUNCTION oem.pobierz_numer_oferty() RETURNS text
+LANGUAGE sql AS $$ SELECT oem.nastepny_numer('oem.numer_oferty_ustawienia', 'OF') $$;
 
 CREATE FUNCTION oem.pobierz_numer_zlecenia() RETURNS text
-LANGUAGE plpgsql AS $$
-DECLARE
-    v_biezacy_rok integer := extract(year FROM current_date)::integer;
-    v_rok integer;
-    v_licznik integer;
-BEGIN
-    SELECT wartosc INTO v_rok FROM oem.numer_zlecenia_ustawienia WHERE nazwa = 'rok' FOR UPDATE;
-    SELECT wartosc INTO v_licznik FROM oem.numer_zlecenia_ustawienia WHERE nazwa = 'licznik' FOR UPDATE;
-    IF v_rok IS NULL OR v_licznik IS NULL THEN
-        RAISE EXCEPTION 'oem.numer_zlecenia_ustawienia lacks the rows ''rok'' and ''licznik''';
-    END IF;
-
-    IF v_rok < v_biezacy_rok THEN
-        UPDATE oem.numer_zlecenia_ustawienia SET wartosc = v_biezacy_rok WHERE nazwa = 'rok';
-        v_rok := v_biezacy_rok;
-        v_licznik := 0;
-    END IF;
-
-    v_licznik := v_licznik + 1;
-    UPDATE oem.numer_zlecenia_ustawienia SET wartosc = v_licznik WHERE nazwa = 'licznik';
-
-    RETURN 'ZL/' || v_licznik || '/' || v_rok;
-END;
-$$;
+LANGUAGE sql AS $$ SELECT oem.nastepny_numer('oem.numer_zlecenia_ustawienia', 'ZL') $$;
 
 -- Starting settings: no number given out yet this year.
 INSERT INTO oem.numer_oferty_ustawienia (nazwa, wartosc)
