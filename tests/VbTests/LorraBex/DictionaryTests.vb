@@ -8,80 +8,6 @@ Imports LorraBex
 ''' </summary>
 Public Class DictionaryTests
 
-    Private Shared Function Unique(ByVal Prefix As String) As String
-        Return Prefix & "-" & Guid.NewGuid().ToString("N").Substring(0, 10)
-    End Function
-
-    ''' <summary>
-    ''' Saves a new RecordType with the property/value pairs in Values, loads it by its id into a new
-    ''' object and compares every value, sets ChangeName to ChangeValue, saves and compares again,
-    ''' finds the id in List, deletes the record and sees it gone from List.
-    ''' </summary>
-    Private Shared Sub RoundTrip(ByVal Db As clsDataBase, ByVal Handler As clsErrorHandler, ByVal RecordType As Type,
-                                 ByVal List As Func(Of DataTable), ByVal ChangeName As String, ByVal ChangeValue As Object,
-                                 ByVal ParamArray Values() As Object)
-        Dim lvarRecord As Object = Activator.CreateInstance(RecordType)
-        For i = 0 To Values.Length - 1 Step 2
-            CallByName(lvarRecord, Values(i), CallType.Let, Values(i + 1))
-        Next
-        lvarRecord.Save(Db, Handler)
-        Assert.True(CInt(lvarRecord.Id) > 0, RecordType.Name & ": the insert gave no id")
-        AssertLoads(Db, Handler, RecordType, lvarRecord.Id, Values)
-
-        CallByName(lvarRecord, ChangeName, CallType.Let, ChangeValue)
-        Values(Array.IndexOf(Values, ChangeName) + 1) = ChangeValue
-        lvarRecord.Save(Db, Handler)
-        AssertLoads(Db, Handler, RecordType, lvarRecord.Id, Values)
-
-        Assert.True(Contains(List(), lvarRecord.Id), RecordType.Name & ": not in the list")
-        lvarRecord.Delete(Db, Handler)
-        Assert.False(Contains(List(), lvarRecord.Id), RecordType.Name & ": still in the list")
-    End Sub
-
-    Private Shared Sub AssertLoads(ByVal Db As clsDataBase, ByVal Handler As clsErrorHandler, ByVal RecordType As Type,
-                                   ByVal Id As Object, ByVal Values() As Object)
-        Dim lvarLoaded As Object = Activator.CreateInstance(RecordType, Id, Db, Handler)
-        For i = 0 To Values.Length - 1 Step 2
-            Assert.Equal(RecordType.Name & "." & Values(i) & "=" & CStr(Values(i + 1)),
-                         RecordType.Name & "." & Values(i) & "=" & CStr(CallByName(lvarLoaded, Values(i), CallType.Get)))
-        Next
-    End Sub
-
-    Private Shared Function Contains(ByVal Table As DataTable, ByVal Id As Object) As Boolean
-        Return Table IsNot Nothing AndAlso Table.Rows.Cast(Of DataRow)().Any(Function(r) CInt(r("id")) = CInt(Id))
-    End Function
-
-    ''' <summary>
-    ''' The ids of a table that has no list function of its own, to see a record there and gone.
-    ''' </summary>
-    Private Shared Function Rows(ByVal Db As clsDataBase, ByVal Handler As clsErrorHandler, ByVal TableName As String) As Func(Of DataTable)
-        Return Function()
-                   Dim lvarTable As New DataTable
-                   lvarTable.Load(New clsSqlRunner(Db, "SELECT id FROM " & TableName, Handler).ExecuteQuery())
-                   Return lvarTable
-               End Function
-    End Function
-
-    ''' <summary>
-    ''' A bare row of a table that another part owns (client, offer, certificate, wire), to refer to.
-    ''' </summary>
-    Private Shared Function NewRow(ByVal Db As clsDataBase, ByVal Handler As clsErrorHandler, ByVal TableName As String) As Integer
-        Dim lvarReader = New clsSqlRunner(Db, "INSERT INTO " & TableName & " DEFAULT VALUES RETURNING id", Handler).ExecuteQuery()
-        lvarReader.Read()
-        Return CInt(lvarReader("id"))
-    End Function
-
-    Private Shared Sub DropRow(ByVal Db As clsDataBase, ByVal Handler As clsErrorHandler, ByVal TableName As String, ByVal Id As Integer)
-        Dim lvarRunner As New clsSqlRunner(Db, "DELETE FROM " & TableName & " WHERE id = ?", Handler)
-        lvarRunner.AddParameter("p_id", Id)
-        lvarRunner.ExecuteQuery().Close()
-    End Sub
-
-    Private Shared Function Saved(Of T)(ByVal Db As clsDataBase, ByVal Handler As clsErrorHandler, ByVal Record As T) As T
-        CObj(Record).Save(Db, Handler)
-        Return Record
-    End Function
-
     <Theory>
     <InlineData(GetType(clsFunkcja), "Nazwa", "PobierzWszystkieFunkcje")>
     <InlineData(GetType(clsFirmaKurierska), "Nazwa", "PobierzWszystkieFirmy")>
@@ -101,7 +27,7 @@ Public Class DictionaryTests
         Dim lvarHandler As New clsErrorHandler
         Dim lvarList = If(ListName Is Nothing, Rows(lvarDb, lvarHandler, "oem.pierwiastek"),
                           Function() CType(RecordType.GetMethod(ListName).Invoke(Nothing, New Object() {lvarDb, lvarHandler}), DataTable))
-        RoundTrip(lvarDb, lvarHandler, RecordType, lvarList, Field, Unique("zmieniona"), Field, Unique(RecordType.Name))
+        RoundTrip(lvarDb, lvarHandler, Activator.CreateInstance(RecordType), {lvarList}, Field, Unique("zmieniona"), Field, Unique(RecordType.Name))
         lvarDb.Close()
         ' With the connection closed, the list function returns Nothing.
         If ListName IsNot Nothing Then Assert.Null(lvarList())
@@ -113,9 +39,9 @@ Public Class DictionaryTests
         Dim lvarDb = TestDb.Open()
         Dim lvarHandler As New clsErrorHandler
         Dim lvarKlient = NewRow(lvarDb, lvarHandler, "oem.klient")
-        RoundTrip(lvarDb, lvarHandler, GetType(clsEmail), Function() clsEmail.PobierzWszystkieEmail(lvarDb, lvarKlient, lvarHandler),
+        RoundTrip(lvarDb, lvarHandler, New clsEmail, {Function() clsEmail.PobierzWszystkieEmail(lvarDb, lvarKlient, lvarHandler)},
                   "Email", Unique("nowy") & "@example.com", "KlientId", lvarKlient, "Email", Unique("adres") & "@example.com")
-        DropRow(lvarDb, lvarHandler, "oem.klient", lvarKlient)
+        DropRows(lvarDb, lvarHandler, "oem.klient", lvarKlient)
         Assert.Empty(lvarHandler)
         lvarDb.Close()
     End Sub
@@ -126,7 +52,7 @@ Public Class DictionaryTests
         Dim lvarHandler As New clsErrorHandler
         Dim lvarStop = Saved(lvarDb, lvarHandler, New clsStop With {.Nazwa = Unique("stop")})
         ' The change sets StopId to the text "null", which is stored as NULL and loads as "null" again.
-        RoundTrip(lvarDb, lvarHandler, GetType(clsGatunek), Function() clsGatunek.PobierzWszystkieGatunki(lvarDb, lvarHandler),
+        RoundTrip(lvarDb, lvarHandler, New clsGatunek, {Function() clsGatunek.PobierzWszystkieGatunki(lvarDb, lvarHandler)},
                   "StopId", "null", "Nazwa", Unique("gatunek"), "NazwaAng", Unique("grade"), "NazwaNiem", Unique("Sorte"),
                   "NormaWykonania", Unique("PN-EN"), "StopId", lvarStop.Id)
         lvarStop.Delete(lvarDb, lvarHandler)
@@ -140,12 +66,11 @@ Public Class DictionaryTests
         Dim lvarHandler As New clsErrorHandler
         Dim lvarGatunek = Saved(lvarDb, lvarHandler, New clsGatunek With {.Nazwa = Unique("gatunek")})
         Dim lvarWaluta = Saved(lvarDb, lvarHandler, New clsWaluta With {.Nazwa = Unique("waluta")})
-        RoundTrip(lvarDb, lvarHandler, GetType(clsMaterial), Function() clsMaterial.PobierzWszystkieGatunki(lvarDb, lvarHandler),
+        RoundTrip(lvarDb, lvarHandler, New clsMaterial, {Function() clsMaterial.PobierzWszystkieGatunki(lvarDb, lvarHandler)},
                   "Cena", "4.5", "GatunkeId", lvarGatunek.Id, "DostawcaId", "null", "DataUtworzenia", Today.AddDays(-3),
                   "Wymiar", "1.25", "Wytop", Unique("wytop"), "Wytrzymalosc", "520.5", "Wydluzenie", "12.5",
                   "Ilosc", "100", "Cena", "3.75", "WalutaId", lvarWaluta.Id)
-        lvarWaluta.Delete(lvarDb, lvarHandler)
-        lvarGatunek.Delete(lvarDb, lvarHandler)
+        DeleteAll(lvarDb, lvarHandler, lvarWaluta, lvarGatunek)
         Assert.Empty(lvarHandler)
         lvarDb.Close()
     End Sub
@@ -155,7 +80,7 @@ Public Class DictionaryTests
         Dim lvarDb = TestDb.Open()
         Dim lvarHandler As New clsErrorHandler
         Dim lvarGrupa = Saved(lvarDb, lvarHandler, New clsGrupaMaszyny With {.Nazwa = Unique("grupa")})
-        RoundTrip(lvarDb, lvarHandler, GetType(clsMaszyna), Function() clsMaszyna.PobierzWszystkieMaszyny(lvarDb, lvarHandler),
+        RoundTrip(lvarDb, lvarHandler, New clsMaszyna, {Function() clsMaszyna.PobierzWszystkieMaszyny(lvarDb, lvarHandler)},
                   "IloscKamieni", 9, "Numer", 4711, "Nazwa", Unique("maszyna"), "Opis", Unique("opis"),
                   "Wydluzenie_1", "1.5", "Wydluzenie_2", "2.25", "GrupaMaszynyId", CInt(lvarGrupa.Id), "IloscKamieni", 7)
         lvarGrupa.Delete(lvarDb, lvarHandler)
@@ -167,7 +92,7 @@ Public Class DictionaryTests
     Public Sub PakowanieSavesLoadsListsAndDeletes()
         Dim lvarDb = TestDb.Open()
         Dim lvarHandler As New clsErrorHandler
-        RoundTrip(lvarDb, lvarHandler, GetType(clsPakowanie), Function() clsPakowanie.PobierzWszystkieOpcje(lvarDb, lvarHandler),
+        RoundTrip(lvarDb, lvarHandler, New clsPakowanie, {Function() clsPakowanie.PobierzWszystkieOpcje(lvarDb, lvarHandler)},
                   "Waga", "30.5", "Nazwa", Unique("paleta"), "Cena", "12.5", "Waga", "25")
         Assert.Empty(lvarHandler)
         lvarDb.Close()
@@ -182,14 +107,12 @@ Public Class DictionaryTests
         Dim lvarGatunek = Saved(lvarDb, lvarHandler, New clsGatunek With {.Nazwa = Unique("gatunek")})
         Dim lvarMaterial = Saved(lvarDb, lvarHandler, New clsMaterial With {.GatunkeId = lvarGatunek.Id, .Wytop = Unique("wytop")})
         ' A -1 id is stored as NULL and loads as -1 again.
-        RoundTrip(lvarDb, lvarHandler, GetType(clsSklad), Rows(lvarDb, lvarHandler, "oem.sklad"),
+        RoundTrip(lvarDb, lvarHandler, New clsSklad, {Rows(lvarDb, lvarHandler, "oem.sklad")},
                   "StopId", -1, "StopId", CInt(lvarStop.Id), "PierwiastekId", lvarPierwiastek.Id)
         Dim lvarSklad = Saved(lvarDb, lvarHandler, New clsSklad With {.StopId = lvarStop.Id, .PierwiastekId = lvarPierwiastek.Id})
-        RoundTrip(lvarDb, lvarHandler, GetType(clsSkladChemiczny), Rows(lvarDb, lvarHandler, "oem.sklad_chemiczny"),
+        RoundTrip(lvarDb, lvarHandler, New clsSkladChemiczny, {Rows(lvarDb, lvarHandler, "oem.sklad_chemiczny")},
                   "Wartosc", "0.35", "Wartosc", "0.12", "SkladId", lvarSklad.Id, "MaterialId", lvarMaterial.Id)
-        For Each lvarRecord As Object In New Object() {lvarSklad, lvarMaterial, lvarGatunek, lvarPierwiastek, lvarStop}
-            lvarRecord.Delete(lvarDb, lvarHandler)
-        Next
+        DeleteAll(lvarDb, lvarHandler, lvarSklad, lvarMaterial, lvarGatunek, lvarPierwiastek, lvarStop)
         Assert.Empty(lvarHandler)
         lvarDb.Close()
     End Sub
@@ -199,9 +122,9 @@ Public Class DictionaryTests
         Dim lvarDb = TestDb.Open()
         Dim lvarHandler As New clsErrorHandler
         Dim lvarOferta = NewRow(lvarDb, lvarHandler, "oem.oferta")
-        RoundTrip(lvarDb, lvarHandler, GetType(clsUwagiOferty), Rows(lvarDb, lvarHandler, "oem.uwagi_oferty"),
+        RoundTrip(lvarDb, lvarHandler, New clsUwagiOferty, {Rows(lvarDb, lvarHandler, "oem.uwagi_oferty")},
                   "Informacje", Unique("zmiana"), "OfertaId", lvarOferta, "Informacje", Unique("uwaga"))
-        DropRow(lvarDb, lvarHandler, "oem.oferta", lvarOferta)
+        DropRows(lvarDb, lvarHandler, "oem.oferta", lvarOferta)
         Assert.Empty(lvarHandler)
         lvarDb.Close()
     End Sub
@@ -212,11 +135,10 @@ Public Class DictionaryTests
         Dim lvarHandler As New clsErrorHandler
         Dim lvarSwiadectwo = NewRow(lvarDb, lvarHandler, "oem.swiadectwo")
         Dim lvarDrut = NewRow(lvarDb, lvarHandler, "tracking.drut")
-        RoundTrip(lvarDb, lvarHandler, GetType(clsWlasciwosciMechaniczne), Rows(lvarDb, lvarHandler, "oem.wlasciwosci_mechaniczne"),
+        RoundTrip(lvarDb, lvarHandler, New clsWlasciwosciMechaniczne, {Rows(lvarDb, lvarHandler, "oem.wlasciwosci_mechaniczne")},
                   "Procent", "14", "SwiadectwoId", lvarSwiadectwo, "DrutId", lvarDrut, "Sila", "450.5",
                   "Wytrzymalosc", "1210", "Procent", "12.5")
-        DropRow(lvarDb, lvarHandler, "tracking.drut", lvarDrut)
-        DropRow(lvarDb, lvarHandler, "oem.swiadectwo", lvarSwiadectwo)
+        DropRows(lvarDb, lvarHandler, "tracking.drut", lvarDrut, "oem.swiadectwo", lvarSwiadectwo)
         Assert.Empty(lvarHandler)
         lvarDb.Close()
     End Sub
@@ -225,17 +147,16 @@ Public Class DictionaryTests
     Public Sub PracownikAndUprawnieniaSaveLoadListAndDelete()
         Dim lvarDb = TestDb.Open()
         Dim lvarHandler As New clsErrorHandler
-        RoundTrip(lvarDb, lvarHandler, GetType(clsPracownik), Function() clsPracownik.PobierzWszystkichPracownikow(lvarDb, lvarHandler),
+        RoundTrip(lvarDb, lvarHandler, New clsPracownik, {Function() clsPracownik.PobierzWszystkichPracownikow(lvarDb, lvarHandler)},
                   "Aktywny", False, "Numer", CStr(New Random().Next(10000, 99999)), "Imie", Unique("Jan"),
                   "Nazwisko", Unique("Kowalski"), "Login", Unique("jkowalski"), "Haslo", Unique("haslo"), "Aktywny", True)
 
         Dim lvarPracownik = Saved(lvarDb, lvarHandler, New clsPracownik With {.Nazwisko = Unique("Nowak")})
         Dim lvarFunkcja = Saved(lvarDb, lvarHandler, New clsFunkcja With {.Nazwa = Unique("funkcja")})
         Dim lvarUprawnienia As Func(Of DataTable) = Function() clsPracownik.PobierzWszystkieUpawnienia(lvarDb, lvarHandler, CInt(lvarPracownik.Id))
-        RoundTrip(lvarDb, lvarHandler, GetType(clsUprawnienia), lvarUprawnienia, "WyznOdczytu", False,
+        RoundTrip(lvarDb, lvarHandler, New clsUprawnienia, {lvarUprawnienia}, "WyznOdczytu", False,
                   "PracownikId", CInt(lvarPracownik.Id), "FunkcjaId", lvarFunkcja.Id, "WyznModyfikacji", True, "WyznOdczytu", True)
-        lvarFunkcja.Delete(lvarDb, lvarHandler)
-        lvarPracownik.Delete(lvarDb, lvarHandler)
+        DeleteAll(lvarDb, lvarHandler, lvarFunkcja, lvarPracownik)
         lvarDb.Close()
         ' With the connection closed, both list functions return Nothing.
         Assert.Null(lvarUprawnienia())

@@ -11,100 +11,6 @@ Public Class OrderTests
 
     Private Shared ReadOnly Dzien As New Date(2026, 3, 14, 10, 20, 30)
 
-    Private Shared Function Unique(ByVal Prefix As String) As String
-        Return Prefix & "-" & Guid.NewGuid().ToString("N").Substring(0, 10)
-    End Function
-
-    ''' <summary>
-    ''' Saves Record with the property/value pairs in Values, loads it by its id into a new object and
-    ''' compares every value, sets ChangeName to ChangeValue, saves and compares again, finds the id in
-    ''' each of Lists, deletes the record and sees it gone from them. Returns the record's id.
-    ''' </summary>
-    Private Shared Function RoundTrip(ByVal Db As clsDataBase, ByVal Handler As clsErrorHandler, ByVal Record As Object,
-                                      ByVal Lists() As Func(Of DataTable), ByVal ChangeName As String, ByVal ChangeValue As Object,
-                                      ByVal ParamArray Values() As Object) As Integer
-        For i = 0 To Values.Length - 1 Step 2
-            CallByName(Record, Values(i), CallType.Let, Values(i + 1))
-        Next
-        Record.Save(Db, Handler)
-        Dim lvarId = CInt(Record.Id)
-        Assert.True(lvarId > 0, Record.GetType().Name & ": the insert gave no id")
-        AssertLoads(Db, Handler, Record.GetType(), Record.Id, Values)
-
-        CallByName(Record, ChangeName, CallType.Let, ChangeValue)
-        Values(Array.IndexOf(Values, ChangeName) + 1) = ChangeValue
-        Record.Save(Db, Handler)
-        AssertLoads(Db, Handler, Record.GetType(), Record.Id, Values)
-
-        For Each lvarList In Lists
-            Assert.True(Contains(lvarList(), lvarId), Record.GetType().Name & ": not in the list")
-        Next
-        Record.Delete(Db, Handler)
-        For Each lvarList In Lists
-            Assert.False(Contains(lvarList(), lvarId), Record.GetType().Name & ": still in the list")
-        Next
-        Return lvarId
-    End Function
-
-    Private Shared Sub AssertLoads(ByVal Db As clsDataBase, ByVal Handler As clsErrorHandler, ByVal RecordType As Type,
-                                   ByVal Id As Object, ByVal Values() As Object)
-        ' The loading constructor (Id, database, handler); its Id is an Integer or a String.
-        Dim lvarNew = RecordType.GetConstructors().First(Function(c) c.GetParameters().Length = 3 AndAlso
-                                                             c.GetParameters()(1).ParameterType Is GetType(clsDataBase))
-        Dim lvarLoaded = lvarNew.Invoke(New Object() {Convert.ChangeType(Id, lvarNew.GetParameters()(0).ParameterType), Db, Handler})
-        For i = 0 To Values.Length - 1 Step 2
-            Assert.Equal(RecordType.Name & "." & Values(i) & "=" & CStr(Values(i + 1)),
-                         RecordType.Name & "." & Values(i) & "=" & CStr(CallByName(lvarLoaded, Values(i), CallType.Get)))
-        Next
-    End Sub
-
-    Private Shared Function Contains(ByVal Table As DataTable, ByVal Id As Integer) As Boolean
-        Return Table IsNot Nothing AndAlso Table.Rows.Cast(Of DataRow)().Any(Function(r) CInt(r("id")) = Id)
-    End Function
-
-    ''' <summary>
-    ''' The first column of the first row of Sql run with Args, or Nothing without a row.
-    ''' </summary>
-    Private Shared Function Scalar(ByVal Db As clsDataBase, ByVal Handler As clsErrorHandler, ByVal Sql As String,
-                                   ByVal ParamArray Args() As Object) As Object
-        Dim lvarRunner As New clsSqlRunner(Db, Sql, Handler)
-        For Each lvarArg In Args
-            lvarRunner.AddParameter("p", lvarArg)
-        Next
-        Using lvarReader = lvarRunner.ExecuteQuery()
-            Return If(lvarReader.Read(), lvarReader(0), Nothing)
-        End Using
-    End Function
-
-    ''' <summary>
-    ''' The ids of a table that has no list function of its own.
-    ''' </summary>
-    Private Shared Function Rows(ByVal Db As clsDataBase, ByVal Handler As clsErrorHandler, ByVal TableName As String) As Func(Of DataTable)
-        Return Function()
-                   Dim lvarTable As New DataTable
-                   lvarTable.Load(New clsSqlRunner(Db, "SELECT id FROM " & TableName, Handler).ExecuteQuery())
-                   Return lvarTable
-               End Function
-    End Function
-
-    ''' <summary>
-    ''' A bare row of a table that no class here writes (order, wire), to refer to.
-    ''' </summary>
-    Private Shared Function NewRow(ByVal Db As clsDataBase, ByVal Handler As clsErrorHandler, ByVal TableName As String) As Integer
-        Return CInt(Scalar(Db, Handler, "INSERT INTO " & TableName & " DEFAULT VALUES RETURNING id"))
-    End Function
-
-    Private Shared Sub DropRows(ByVal Db As clsDataBase, ByVal Handler As clsErrorHandler, ByVal ParamArray TablesAndIds() As Object)
-        For i = 0 To TablesAndIds.Length - 1 Step 2
-            Scalar(Db, Handler, "DELETE FROM " & TablesAndIds(i) & " WHERE id = ?::integer", TablesAndIds(i + 1))
-        Next
-    End Sub
-
-    Private Shared Function Saved(Of T)(ByVal Db As clsDataBase, ByVal Handler As clsErrorHandler, ByVal Record As T) As T
-        CObj(Record).Save(Db, Handler)
-        Return Record
-    End Function
-
     <Fact>
     Public Sub KlientSavesLoadsListsAndDeletesAndListsItsAddresses()
         Dim lvarDb = TestDb.Open()
@@ -168,9 +74,7 @@ Public Class OrderTests
                    Function() clsOferta.PobierzWszystkieWysylki(lvarDb, lvarHandler, lvarOferta.ID)},
                   "DataWysylki", Dzien.AddDays(1), "OfertaId", lvarOferta.ID, "DataWysylki", Dzien, "PracownikID", lvarPracownik)
 
-        For Each lvarRecord As Object In New Object() {lvarEmail2, lvarEmail, lvarOferta, lvarWaluta, lvarGatunek, lvarKlient}
-            lvarRecord.Delete(lvarDb, lvarHandler)
-        Next
+        DeleteAll(lvarDb, lvarHandler, lvarEmail2, lvarEmail, lvarOferta, lvarWaluta, lvarGatunek, lvarKlient)
         DropRows(lvarDb, lvarHandler, "oem.zlecenie", lvarZlecenie, "oem.pracownik", lvarPracownik)
         Assert.Empty(lvarHandler)
         lvarDb.Close()
@@ -225,9 +129,7 @@ Public Class OrderTests
                   "Waga", "31", "WysylkaId", lvarWysylka.ID, "Waga", "25.5", "NumerListuPrzewozowego", Unique("LP"),
                   "FirmaKurierskaId", lvarFirma.Id)
 
-        For Each lvarRecord As Object In New Object() {lvarFirma, lvarPozycja, lvarWysylka, lvarPakowanie}
-            lvarRecord.Delete(lvarDb, lvarHandler)
-        Next
+        DeleteAll(lvarDb, lvarHandler, lvarFirma, lvarPozycja, lvarWysylka, lvarPakowanie)
         DropRows(lvarDb, lvarHandler, "oem.zlecenie", lvarZlecenie, "oem.pracownik", lvarPracownik)
         Assert.Empty(lvarHandler)
         lvarDb.Close()
@@ -251,9 +153,7 @@ Public Class OrderTests
         RoundTrip(lvarDb, lvarHandler, New clsSwiadectwoSkladChemiczny, {Rows(lvarDb, lvarHandler, "oem.swiadectwo_sklad_chemiczny")},
                   "Wartosc", "0.12", "SwiadectwoId", lvarSwiadectwo.Id, "PierwiastekId", lvarPierwiastek.Id, "Wartosc", "18.5")
 
-        For Each lvarRecord As Object In New Object() {lvarSwiadectwo, lvarPierwiastek, lvarKlient}
-            lvarRecord.Delete(lvarDb, lvarHandler)
-        Next
+        DeleteAll(lvarDb, lvarHandler, lvarSwiadectwo, lvarPierwiastek, lvarKlient)
         Assert.Empty(lvarHandler)
         lvarDb.Close()
     End Sub
@@ -292,9 +192,7 @@ Public Class OrderTests
         clsWydrukSpecyfikacji.UsunKlucz(lvarDb, lvarHandler, lvarKluczSpecyfikacji)
         Assert.Equal(0, CInt(Scalar(lvarDb, lvarHandler, conSpecyfikacja, lvarKluczSpecyfikacji, lvarPozycja.Id, lvarPaczka.Id)))
 
-        For Each lvarRecord As Object In New Object() {lvarPaczka, lvarWysylka, lvarKroki(0), lvarKroki(1), lvarGrupa}
-            lvarRecord.Delete(lvarDb, lvarHandler)
-        Next
+        DeleteAll(lvarDb, lvarHandler, lvarPaczka, lvarWysylka, lvarKroki(0), lvarKroki(1), lvarGrupa)
         DropRows(lvarDb, lvarHandler, "oem.schemat_produkcji", lvarSchemat)
         lvarPozycja.Delete(lvarDb, lvarHandler)
         DropRows(lvarDb, lvarHandler, "oem.zlecenie", lvarZlecenie, "oem.pracownik", lvarPracownik)

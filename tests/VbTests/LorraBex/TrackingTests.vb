@@ -54,13 +54,8 @@ Public Class TrackingFixture
 
     Public Function Add(ByVal Table As String, ByVal Columns As String, ByVal ParamArray Values() As Object) As Integer
         mvarNextId += 1
-        Dim lvarRunner As New clsSqlRunner(Db, "INSERT INTO " & Table & " (id, " & Columns & ") VALUES (?" &
-                                           String.Concat(Enumerable.Repeat(", ?", Values.Length)) & ")", New clsErrorHandler)
-        lvarRunner.AddParameter("p_id", mvarNextId)
-        For Each lvarValue In Values
-            lvarRunner.AddParameter("p", lvarValue)
-        Next
-        lvarRunner.ExecuteQuery().Close()
+        Scalar(Db, New clsErrorHandler, "INSERT INTO " & Table & " (id, " & Columns & ") VALUES (?" &
+               String.Concat(Enumerable.Repeat(", ?", Values.Length)) & ")", {CObj(mvarNextId)}.Concat(Values).ToArray())
         Track(Table, mvarNextId)
         Return mvarNextId
     End Function
@@ -69,22 +64,10 @@ Public Class TrackingFixture
         mvarRows.Add(Tuple.Create(Table, Id))
     End Sub
 
-    ''' <summary>
-    ''' The first value of the query's first row, or Nothing.
-    ''' </summary>
-    Public Function Scalar(ByVal Sql As String, ByVal ParamArray Values() As Object) As Object
-        Dim lvarRunner As New clsSqlRunner(Db, Sql, New clsErrorHandler)
-        For Each lvarValue In Values
-            lvarRunner.AddParameter("p", lvarValue)
-        Next
-        Dim lvarReader = lvarRunner.ExecuteQuery()
-        Return If(lvarReader.Read(), lvarReader(0), Nothing)
-    End Function
-
     Public Sub Dispose() Implements IDisposable.Dispose
-        Scalar("DELETE FROM tracking.tmp_wydruku_schematu WHERE id_schematu_produkcji = ?", Schemat(0))
+        Scalar(Db, New clsErrorHandler, "DELETE FROM tracking.tmp_wydruku_schematu WHERE id_schematu_produkcji = ?", Schemat(0))
         For i = mvarRows.Count - 1 To 0 Step -1
-            Scalar("DELETE FROM " & mvarRows(i).Item1 & " WHERE id = ?::integer", mvarRows(i).Item2)
+            DropRows(Db, New clsErrorHandler, mvarRows(i).Item1, mvarRows(i).Item2)
         Next
         Db.Close()
     End Sub
@@ -106,10 +89,6 @@ Public Class TrackingTests
         F = Fixture
     End Sub
 
-    Private Function Unique(ByVal Prefix As String) As String
-        Return Prefix & "-" & Guid.NewGuid().ToString("N").Substring(0, 10)
-    End Function
-
     Private Sub RoundTrip(ByVal Record As Object, ByVal Table As String, ByVal Change As Action(Of Object),
                           Optional ByVal List As Func(Of DataTable) = Nothing)
         Dim lvarHandler As New clsErrorHandler
@@ -126,7 +105,7 @@ Public Class TrackingTests
         End If
 
         Record.Delete(F.Db, lvarHandler)
-        Assert.Equal(0L, CLng(F.Scalar("SELECT count(*) FROM " & Table & " WHERE id = ?::integer", Record.Id)))
+        Assert.Equal(0L, CLng(Scalar(F.Db, New clsErrorHandler, "SELECT count(*) FROM " & Table & " WHERE id = ?::integer", Record.Id)))
         Assert.Empty(lvarHandler)
     End Sub
 
@@ -289,7 +268,7 @@ Public Class TrackingTests
         Assert.Equal({F.PozycjaSchematu(1), 2.5, DBNull.Value, ""}, lvarRows.Rows(1).ItemArray.Skip(6))
         Assert.Equal(2, lvarRows.Rows.Count)
 
-        Dim lvarCount = Function(k As String) CLng(F.Scalar("SELECT count(*) FROM tracking.tmp_wydruku_schematu WHERE klucz = ?", k))
+        Dim lvarCount = Function(k As String) CLng(Scalar(F.Db, New clsErrorHandler, "SELECT count(*) FROM tracking.tmp_wydruku_schematu WHERE klucz = ?", k))
         clsTrWydrukSchematu.UsunKlucz(F.Db, lvarHandler, lvarKey)
         Assert.Equal(0L, lvarCount(lvarKey))
         Assert.Equal(2L, lvarCount(lvarOther))
