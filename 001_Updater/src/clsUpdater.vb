@@ -345,11 +345,11 @@ Public Class clsUpdater
         Dim vAppFile As clsFiles
 
         For Each vAppFile In files
-            If IO.File.Exists(Application.StartupPath & "\Backup\" & vAppFile.FileName & ".old" & mVarAppVersion - 1) = True Then
+            If IO.File.Exists(Application.StartupPath & "\Backup" & vAppFile.SubFolder & vAppFile.FileName & ".old" & mVarAppVersion - 1) = True Then
 
                 Try
-                    IO.File.SetAttributes(Application.StartupPath & "\Backup\" & vAppFile.FileName & ".old" & mVarAppVersion - 1, IO.FileAttributes.Normal)
-                    IO.File.Delete(Application.StartupPath & "\Backup\" & vAppFile.FileName & ".old" & mVarAppVersion - 1)
+                    IO.File.SetAttributes(Application.StartupPath & "\Backup" & vAppFile.SubFolder & vAppFile.FileName & ".old" & mVarAppVersion - 1, IO.FileAttributes.Normal)
+                    IO.File.Delete(Application.StartupPath & "\Backup" & vAppFile.SubFolder & vAppFile.FileName & ".old" & mVarAppVersion - 1)
                 Catch ex As Exception
 
                     MsgBox("Blad usuwania pliku " & vAppFile.FileName & ".old" & vbCrLf & ex.Message & " " & ex.StackTrace, MsgBoxStyle.Critical, "Message")
