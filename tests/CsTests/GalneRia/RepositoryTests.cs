@@ -195,6 +195,43 @@ namespace CsTests.GalneRia
         }
 
         [Fact]
+        public void MaszynaPozycjiSchematu_ReadsItsMachine()
+        {
+            var maszyna = new Maszyna { Nazwa = Unique("M") };
+            var przypisanie = new MaszynaPozycjiSchematu { Maszyna = maszyna, Szereg = true };
+            InUnitOfWork(uow =>
+            {
+                new Repository<Maszyna>(uow).Add(maszyna);
+                new Repository<MaszynaPozycjiSchematu>(uow).Add(przypisanie);
+            });
+
+            InUnitOfWork(uow =>
+            {
+                var loaded = new Repository<MaszynaPozycjiSchematu>(uow).GetEntityMatching(new IdSpecification<MaszynaPozycjiSchematu>(przypisanie.Id));
+                Assert.Equal(maszyna.Nazwa, loaded.Maszyna.Nazwa);
+                new Repository<MaszynaPozycjiSchematu>(uow).Delete(loaded);
+                new Repository<Maszyna>(uow).Delete(loaded.Maszyna);
+            });
+        }
+
+        [Fact]
+        public void DeletingAProduct_KeepsItsTypeAndTheOtherProducts()
+        {
+            var type = new ProductType { Name = Unique("PT") };
+            var kept = new Product { Name = Unique("P"), ProductType = type };
+            var deleted = new Product { Name = Unique("P"), ProductType = type };
+            InUnitOfWork(uow => new Repository<Product>(uow).Add(new[] { kept, deleted }));
+
+            InUnitOfWork(uow => new Repository<Product>(uow).Delete(new Repository<Product>(uow).GetAll().Single(p => p.Name == deleted.Name)));
+            InUnitOfWork(uow =>
+            {
+                var loaded = new Repository<ProductType>(uow).GetEntityMatching(new IdSpecification<ProductType>(type.Id));
+                Assert.Equal(new[] { kept.Name }, loaded.Products.Select(p => p.Name));
+                new Repository<ProductType>(uow).Delete(loaded);
+            });
+        }
+
+        [Fact]
         public void Drut_ReadsItsParentsAndItsChildrenApart()
         {
             var parent = new Drut { Uwagi = Unique("D") };

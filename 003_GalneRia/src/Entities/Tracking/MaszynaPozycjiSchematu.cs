@@ -1,5 +1,6 @@
 using System;
 using GalneRia.Entities.Interfaces;
+using GalneRia.Entities.OEM;
 
 namespace GalneRia.Entities.Tracking
 {
@@ -16,10 +17,9 @@ namespace GalneRia.Entities.Tracking
         public virtual Boolean Szereg { get; set; }
         public virtual PozycjaSchematu PozycjaSchematu { get; set; }
         /// <summary>
-        /// Maszyna has type MaszynaPozycjiSchematu, so it refers to another assignment of this same
-        /// class, not to a machine entity.
+        /// The machine (oem.maszyna) assigned to the step.
         /// </summary>
-        public virtual MaszynaPozycjiSchematu Maszyna { get; set; }
+        public virtual Maszyna Maszyna { get; set; }
         #endregion
 
         #region NHibernate

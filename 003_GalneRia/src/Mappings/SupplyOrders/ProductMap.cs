@@ -17,9 +17,9 @@ namespace GalneRia.Mappings.SupplyOrders
 
             Map(x => x.Name);
 
-            // Cascade.All means deleting a product also deletes its product type, and through that
-            // type's own cascade, its other products too.
-            References(x => x.ProductType).Column("product_type_id").Cascade.All();
+            // Saving a product also saves a new product type; deleting a product leaves its type and
+            // the type's other products in place.
+            References(x => x.ProductType).Column("product_type_id").Cascade.SaveUpdate();
         }
     }
 }
