@@ -226,8 +226,7 @@ Public Class clsPozycjeOferty
 	End Property
 
 	''' <summary>
-	''' Ids and Rabat start at -1, meaning unset. Id -1 makes Save insert. WalutaId is not set
-	''' here and starts at 0.
+	''' Ids and Rabat start at -1, meaning unset. Id -1 makes Save insert.
 	''' </summary>
 	Public Sub New()
 		mvarId = -1
@@ -248,6 +247,7 @@ Public Class clsPozycjeOferty
 		mvarWytrzymaloscMax = String.Empty
 		mvarPakowanieId = -1
 		mvarCenaOpakowania = False
+		mvarWalutaId = -1
 		mvarPowierzonyMaterial = False
 		mvarSwiadectwo = False
 		mvarMagazynId = -1

@@ -24,6 +24,7 @@ Public Class clsPozycjeZlecenia
         mvarWytrzymaloscMax = String.Empty
         mvarPakowanieId = -1
         mvarCenaOpakowania = False
+        mvarWalutaId = -1
         mvarPowierzonyMaterial = False
         mvarMagazynId = -1
         

@@ -9,8 +9,7 @@
 -- the id first or in the middle, it names its values in a VALUES list (p) and updates FROM it.
 -- The classes keep "no value" as -1 in id fields (as the text "null" in the ids and dimensions of
 -- clsPozycjeSchematuProdukcji, as "" in the text fields of numbers) and turn NULL back into that
--- on load, so the texts store those markers as NULL. WalutaId of the offer and order positions
--- starts at 0 (the parameterless constructors leave it unset), so 0 is stored as NULL there too.
+-- on load, so the texts store those markers as NULL.
 -- clsSwiadectwo sends its dates as text through CStr; a Date left unset (Date.MinValue) gives the
 -- time-only text 00:00:00, stored as NULL, which loads as Date.MinValue again.
 
@@ -74,7 +73,7 @@ INSERT INTO queries_oem.cls_pozycje_oferty (id, query) VALUES
        cena_opakowania, waluta_id, powierzony_material, magazyn_id, swiadectwo)
      VALUES (NULLIF(?::integer, -1), NULLIF(?::text, '''')::integer, NULLIF(?::integer, -1), ?, ?, ?, ?, ?, ?,
        NULLIF(?::integer, -1), ?, NULLIF(?::text, '''')::double precision, ?::integer, ?, NULLIF(?::integer, -1),
-       ?::boolean, NULLIF(NULLIF(?::integer, -1), 0), ?::boolean, NULLIF(?::integer, -1), ?::boolean)
+       ?::boolean, NULLIF(?::integer, -1), ?::boolean, NULLIF(?::integer, -1), ?::boolean)
      RETURNING id'),
 -- The update sends stan_zlecenia after uwagi and the id between cena_opakowania and waluta_id.
 (3, 'WITH p (oferta_id, numer_pozycji, gatunek_id, wymiar, tol_dolna, tol_gorna, wydluzenie, wytrzymalosc_min, ilosc,
@@ -83,7 +82,7 @@ INSERT INTO queries_oem.cls_pozycje_oferty (id, query) VALUES
        (VALUES (NULLIF(?::integer, -1), NULLIF(?::text, '''')::integer, NULLIF(?::integer, -1), ?::text, ?::text,
                 ?::text, ?::text, ?::text, ?::text, NULLIF(?::integer, -1), ?::text, ?::text,
                 NULLIF(?::text, '''')::double precision, ?::integer, ?::text, NULLIF(?::integer, -1), ?::boolean,
-                ?::integer, NULLIF(NULLIF(?::integer, -1), 0), ?::boolean, NULLIF(?::integer, -1), ?::boolean))
+                ?::integer, NULLIF(?::integer, -1), ?::boolean, NULLIF(?::integer, -1), ?::boolean))
      UPDATE oem.pozycje_oferty t SET oferta_id = p.oferta_id, numer_pozycji = p.numer_pozycji,
        gatunek_id = p.gatunek_id, wymiar = p.wymiar, tol_dolna = p.tol_dolna, tol_gorna = p.tol_gorna,
        wydluzenie = p.wydluzenie, wytrzymalosc_min = p.wytrzymalosc_min, ilosc = p.ilosc,
@@ -145,7 +144,7 @@ INSERT INTO queries_oem.cls_pozycje_zlecenia (id, query) VALUES
        wytrzymalosc_max, pakowanie_id, cena_opakowania, waluta_id, powierzony_material, magazyn_id)
      VALUES (NULLIF(?::integer, -1), NULLIF(?::text, '''')::integer, NULLIF(?::integer, -1), ?, ?::boolean, ?, ?, ?,
        ?, ?, NULLIF(?::integer, -1), ?, ?, NULLIF(?::text, '''')::double precision, ?, NULLIF(?::integer, -1),
-       ?::boolean, NULLIF(NULLIF(?::integer, -1), 0), ?::boolean, NULLIF(?::integer, -1))
+       ?::boolean, NULLIF(?::integer, -1), ?::boolean, NULLIF(?::integer, -1))
      RETURNING id'),
 -- The update sends the id between cena_opakowania and waluta_id.
 (3, 'WITH p (zlecenie_id, numer_pozycji, gatunek_id, wymiar, swiadectwo, tol_dolna, tol_gorna, wydluzenie,
@@ -154,7 +153,7 @@ INSERT INTO queries_oem.cls_pozycje_zlecenia (id, query) VALUES
        (VALUES (NULLIF(?::integer, -1), NULLIF(?::text, '''')::integer, NULLIF(?::integer, -1), ?::text, ?::boolean,
                 ?::text, ?::text, ?::text, ?::text, ?::text, NULLIF(?::integer, -1), ?::text, ?::text,
                 NULLIF(?::text, '''')::double precision, ?::text, NULLIF(?::integer, -1), ?::boolean, ?::integer,
-                NULLIF(NULLIF(?::integer, -1), 0), ?::boolean, NULLIF(?::integer, -1)))
+                NULLIF(?::integer, -1), ?::boolean, NULLIF(?::integer, -1)))
      UPDATE oem.pozycje_zlecenia t SET zlecenie_id = p.zlecenie_id, numer_pozycji = p.numer_pozycji,
        gatunek_id = p.gatunek_id, wymiar = p.wymiar, swiadectwo = p.swiadectwo, tol_dolna = p.tol_dolna,
        tol_gorna = p.tol_gorna, wydluzenie = p.wydluzenie, wytrzymalosc_min = p.wytrzymalosc_min, ilosc = p.ilosc,

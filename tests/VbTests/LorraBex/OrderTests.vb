@@ -59,6 +59,10 @@ Public Class OrderTests
                   "WytrzymaloscMax", "520", "PakowaniaId", -1, "CenaOpakowania", True, "WalutaId", lvarWaluta.Id,
                   "PowierzonyMaterial", True, "MagazynId", -1, "Swiadectwo", True)
 
+        ' A position left without a currency is stored without one and loads as such.
+        Dim lvarPozycja = Saved(lvarDb, lvarHandler, New clsPozycjeOferty With {.OfertaId = lvarOferta.ID})
+        AssertLoads(lvarDb, lvarHandler, GetType(clsPozycjeOferty), lvarPozycja.Id, {"WalutaId", lvarPozycja.WalutaId})
+
         Dim lvarEmail = Saved(lvarDb, lvarHandler, New clsEmail With {.KlientId = lvarKlient.Id, .Email = Unique("a") & "@example.com"})
         Dim lvarEmail2 = Saved(lvarDb, lvarHandler, New clsEmail With {.KlientId = lvarKlient.Id, .Email = Unique("b") & "@example.com"})
         RoundTrip(lvarDb, lvarHandler, New clsOfertaAdresEmail,
@@ -74,7 +78,7 @@ Public Class OrderTests
                    Function() clsOferta.PobierzWszystkieWysylki(lvarDb, lvarHandler, lvarOferta.ID)},
                   "DataWysylki", Dzien.AddDays(1), "OfertaId", lvarOferta.ID, "DataWysylki", Dzien, "PracownikID", lvarPracownik)
 
-        DeleteAll(lvarDb, lvarHandler, lvarEmail2, lvarEmail, lvarOferta, lvarWaluta, lvarGatunek, lvarKlient)
+        DeleteAll(lvarDb, lvarHandler, lvarPozycja, lvarEmail2, lvarEmail, lvarOferta, lvarWaluta, lvarGatunek, lvarKlient)
         DropRows(lvarDb, lvarHandler, "oem.zlecenie", lvarZlecenie, "oem.pracownik", lvarPracownik)
         Assert.Empty(lvarHandler)
         lvarDb.Close()
@@ -118,6 +122,7 @@ Public Class OrderTests
 
         Dim lvarWysylka = Saved(lvarDb, lvarHandler, New clsWysylka With {.ZlecenieID = lvarZlecenie})
         Dim lvarPozycja = Saved(lvarDb, lvarHandler, New clsPozycjeZlecenia With {.ZlecenieId = lvarZlecenie})
+        AssertLoads(lvarDb, lvarHandler, GetType(clsPozycjeZlecenia), lvarPozycja.Id, {"WalutaId", lvarPozycja.WalutaId})
         RoundTrip(lvarDb, lvarHandler, New clsPozycjeWysylki,
                   {Function() clsWysylka.PobierzWszystkiePozycje(lvarDb, lvarHandler, lvarWysylka.ID)},
                   "Ilosc", "80", "WysylkaId", lvarWysylka.ID, "PozycjeZleceniaId", lvarPozycja.Id, "Ilosc", "120.5")
