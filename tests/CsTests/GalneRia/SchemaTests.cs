@@ -30,15 +30,7 @@ namespace CsTests.GalneRia
 
         private static void GetAll<T>() where T : class
         {
-            var unitOfWork = new UnitOfWork();
-            try
-            {
-                new Repository<T>(unitOfWork).GetAll();
-            }
-            finally
-            {
-                unitOfWork.Dispose();
-            }
+            RepositoryTests.InUnitOfWork(unitOfWork => new Repository<T>(unitOfWork).GetAll());
         }
 
         [Fact]

@@ -24,14 +24,14 @@ Public Class UpdaterTests
 
     Public Sub New()
         CleanUp()
-        RunSql("DELETE FROM applications WHERE name = ?", Application.ProductName)
-        RunSql("INSERT INTO applications (name, version) VALUES (?, 2)", Application.ProductName)
-        RunSql("INSERT INTO files (application_id, version, sub_folder, file_name, content) SELECT id, 2, ?, ?, '\x00'::bytea FROM applications WHERE name = ?", "\", "updater_test_a.txt", Application.ProductName)
-        RunSql("INSERT INTO files (application_id, version, sub_folder, file_name, content) SELECT id, 2, ?, ?, '\x00'::bytea FROM applications WHERE name = ?", conSubFolder, "updater_test_b.txt", Application.ProductName)
+        Scalar(mvarDb, New clsErrorHandler, "DELETE FROM applications WHERE name = ?", Application.ProductName)
+        Scalar(mvarDb, New clsErrorHandler, "INSERT INTO applications (name, version) VALUES (?, 2)", Application.ProductName)
+        Scalar(mvarDb, New clsErrorHandler, "INSERT INTO files (application_id, version, sub_folder, file_name, content) SELECT id, 2, ?, ?, '\x00'::bytea FROM applications WHERE name = ?", "\", "updater_test_a.txt", Application.ProductName)
+        Scalar(mvarDb, New clsErrorHandler, "INSERT INTO files (application_id, version, sub_folder, file_name, content) SELECT id, 2, ?, ?, '\x00'::bytea FROM applications WHERE name = ?", conSubFolder, "updater_test_b.txt", Application.ProductName)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        RunSql("DELETE FROM applications WHERE name = ?", Application.ProductName)
+        Scalar(mvarDb, New clsErrorHandler, "DELETE FROM applications WHERE name = ?", Application.ProductName)
         mvarDb.Close()
         CleanUp()
     End Sub
@@ -151,13 +151,5 @@ Public Class UpdaterTests
     Private Shared Function Local(ByVal RelativePath As String) As String
         Return (Application.StartupPath & RelativePath).Replace("\"c, "/"c)
     End Function
-
-    Private Sub RunSql(ByVal SqlText As String, ByVal ParamArray Values() As Object)
-        Dim lvarRunner As New clsSqlRunner(mvarDb, SqlText, New clsErrorHandler)
-        For Each lvarValue In Values
-            lvarRunner.AddParameter("p", lvarValue)
-        Next
-        lvarRunner.ExecuteQuery().Close()
-    End Sub
 
 End Class
