@@ -7,7 +7,6 @@ using GalneRia;
 using GalneRia.DataAccess;
 using GalneRia.Entities.OEM;
 using GalneRia.Specification.GeneralSpecifications;
-using GalneRia.Specification.OemSpecifications;
 using GalneRia.Validation.OEM;
 
 namespace GalneRiaExample
@@ -84,11 +83,10 @@ namespace GalneRiaExample
             try
             {
                 unitOfWork.BeginTransaction();
-                // The client's orders come from the database; Zlecenie.Data (its order date) is not
-                // mapped, so the date range is checked on the orders read.
+                // The orders of the last week by their order date (Zlecenie.Data), then this client's among them.
                 var lastWeek = new DateRangeSpecification<Zlecenie>(DateTime.Today.AddDays(-7), DateTime.Today);
-                var orders = new Repository<Zlecenie>(unitOfWork).GetAllMatching(new KlientSpecification<Zlecenie>(klient))
-                    .Where(lastWeek.IsSatisfiedBy).ToList();
+                var orders = new Repository<Zlecenie>(unitOfWork).GetAllMatching(lastWeek)
+                    .Where(order => order.Klient != null && order.Klient.Id == klient.Id).ToList();
                 Console.WriteLine("Orders of {0} from the last week: {1}", klient.NazwaSkrocona, orders.Count);
                 foreach (var order in orders)
                 {

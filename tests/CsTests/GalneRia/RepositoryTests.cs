@@ -195,6 +195,18 @@ namespace CsTests.GalneRia
         }
 
         [Fact]
+        public void Pracownik_Role_HoldsAPermissionAddedToUprawnienia()
+        {
+            var funkcja = new Funkcja { Nazwa = "Magazyn" };
+            var uprawnienie = new Uprawienie { Funkcja = funkcja, WyznOdczytu = true };
+            var pracownik = new Pracownik();
+
+            pracownik.Uprawnienia.Add(7, uprawnienie);
+
+            Assert.Same(uprawnienie, pracownik.Role["Magazyn"]);
+        }
+
+        [Fact]
         public void MaszynaPozycjiSchematu_ReadsItsMachine()
         {
             var maszyna = new Maszyna { Nazwa = Unique("M") };

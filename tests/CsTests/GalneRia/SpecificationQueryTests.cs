@@ -43,6 +43,23 @@ namespace CsTests.GalneRia
         }
 
         [Fact]
+        public void DateSpecifications_FindAZlecenieByItsOrderDate()
+        {
+            var day = new DateTime(2033, 1, 1).AddDays(new Random().Next(3000));
+            var zlecenie = new Zlecenie { Numer = Unique("ZL"), DataUtworzenia = day.AddDays(-3), DataZamowienia = day };
+            InUnitOfWork(uow => new Repository<Zlecenie>(uow).Add(zlecenie));
+
+            InUnitOfWork(uow =>
+            {
+                var repository = new Repository<Zlecenie>(uow);
+                Assert.Equal(zlecenie.Id, repository.GetAllMatching(new DateSpecification<Zlecenie>(day)).Single().Id);
+                Assert.Equal(zlecenie.Id, repository.GetAllMatching(new DateRangeSpecification<Zlecenie>(day.AddDays(-1), day)).Single().Id);
+                Assert.Empty(repository.GetAllMatching(new DateRangeSpecification<Zlecenie>(day.AddDays(-4), day.AddDays(-2))));
+                repository.Delete(repository.GetEntityMatching(new IdSpecification<Zlecenie>(zlecenie.Id)));
+            });
+        }
+
+        [Fact]
         public void KlientSpecification_FindsTheOrdersOfOneClient()
         {
             var klient = new Klient { NazwaSkrocona = Unique("K") };

@@ -5,6 +5,7 @@ using System.Linq;
 using CommonServiceLocator;
 using FluentValidation;
 using GalneRia.Entities.OEM;
+using GalneRia.Validation;
 using GalneRia.Validation.OEM;
 using Xunit;
 
@@ -95,6 +96,25 @@ namespace CsTests.GalneRia
             _knownMelts.Add(CompleteMelt(fault == "number taken" ? "V-10" : "V-11"));
 
             Assert.Equal(new[] { message }, melt.Validate().Errors.Select(e => e.ErrorMessage));
+        }
+
+        private sealed class StaffNumberValidator : AbstractValidator<Pracownik>
+        {
+            public StaffNumberValidator(IEnumerable<Pracownik> staff)
+            {
+                RuleFor(x => x.Numer).IsUnique(staff);
+            }
+        }
+
+        [Fact]
+        public void IsUnique_ComparesANumberThroughToString()
+        {
+            var first = new Pracownik { Numer = 12 };
+            var second = new Pracownik { Numer = 12 };
+            var staff = new[] { first, new Pracownik { Numer = 13 } };
+
+            Assert.True(new StaffNumberValidator(staff).Validate(first).IsValid);
+            Assert.False(new StaffNumberValidator(staff).Validate(second).IsValid);
         }
 
         [Fact]

@@ -45,7 +45,7 @@ namespace GalneRia.Entities.OEM
             get {
                 // Rebuilt from Uprawnienia when empty, for instance after NHibernate sets the
                 // backing data without the setter.
-                if (_role == null)
+                if (_role == null || _role.Count == 0)
                 {
                     _role = Uprawnienia.ToDictionary(x => x.Value.Funkcja.Nazwa, x => x.Value);
                 }

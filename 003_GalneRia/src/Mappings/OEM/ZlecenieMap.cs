@@ -16,6 +16,8 @@ namespace GalneRia.Mappings.OEM
             Map(x => x.Numer);
             Map(x => x.DataUtworzenia).Column("data_utworzenia");
             Map(x => x.DataZamowienia).Column("data_zamowienia");
+            // Data has no setter and always equals DataZamowienia: read from the same column, never written.
+            Map(x => x.Data).Column("data_zamowienia").Access.ReadOnly().Not.Insert().Not.Update();
             Map(x => x.Termin);
             Map(x => x.Uwagi);
             Map(x => x.Tracking);

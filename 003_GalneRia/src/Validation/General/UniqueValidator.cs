@@ -22,7 +22,7 @@ namespace GalneRia.Validation.General
             // The edited item is recognised through Equals, so it is not reported as clashing with
             // itself.
             T editedItem = context.InstanceToValidate as T;
-            string newValue = context.PropertyValue as string;
+            string newValue = context.PropertyValue?.ToString();
             PropertyInfo property = typeof (T).GetProperty(context.PropertyName);
 
             // Values are compared as strings through ToString. An empty collection always passes.
