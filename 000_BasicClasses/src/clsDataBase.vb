@@ -2,7 +2,8 @@ Imports System.Data.Odbc
 
 ''' <summary>
 ''' An open ODBC connection to one database. A connection that cannot be opened is reported to
-''' the error handler and thrown to the caller.
+''' the error handler and thrown to the caller. The session reads dates in the current culture's
+''' day/month/year order.
 ''' </summary>
 Public Class clsDataBase
 
@@ -29,6 +30,15 @@ Public Class clsDataBase
             ErrorHandler.AddError(New clsError(ex.Message, clsApplicationConst.conErrorTypeError, ex))
             Throw
         End Try
+
+        ' The record classes send dates as text in the current culture (CStr), so the session reads
+        ' them in the day/month/year order of its short date pattern; the output stays ISO.
+        Dim lvarPattern = Globalization.CultureInfo.CurrentCulture.DateTimeFormat.ShortDatePattern
+        Dim lvarOrder = New String("dMy".OrderBy(Function(c) lvarPattern.IndexOf(c)).ToArray()).ToUpperInvariant()
+        Using lvarDateStyle As New OdbcCommand("SELECT set_config('DateStyle', ?, false)", mvarConnection)
+            lvarDateStyle.Parameters.AddWithValue("p_datestyle", "ISO, " & lvarOrder)
+            lvarDateStyle.ExecuteNonQuery()
+        End Using
     End Sub
 
     Public ReadOnly Property IsOpen() As Boolean

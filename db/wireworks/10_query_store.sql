@@ -3,6 +3,11 @@
 CREATE SCHEMA queries_oem;
 CREATE SCHEMA queries_tracking;
 
+-- A number that a record class holds as text made in the current culture (CStr): "12,5" under
+-- pl-PL reads as 12.5, as "12.5" does under the invariant culture.
+CREATE FUNCTION liczba(text) RETURNS double precision LANGUAGE sql IMMUTABLE
+    AS $$ SELECT replace($1, ',', '.')::double precision $$;
+
 CREATE TABLE queries_oem.cls_email (id integer PRIMARY KEY, query text NOT NULL);
 CREATE TABLE queries_oem.cls_firma_kurierska (id integer PRIMARY KEY, query text NOT NULL);
 CREATE TABLE queries_oem.cls_funkcja (id integer PRIMARY KEY, query text NOT NULL);

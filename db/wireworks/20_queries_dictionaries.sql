@@ -9,7 +9,8 @@
 -- The classes keep "no value" as -1 in their reference ids, as the text "null" in clsGatunek.StopId
 -- and clsMaterial.DostawcaId / WalutaId, and as "" in the text fields that hold numbers (they load
 -- NULL back as those); the texts store these markers as NULL, so a new record's unset references
--- pass the foreign keys.
+-- pass the foreign keys. Numbers held as text go through liczba() (10_query_store.sql), which takes
+-- the decimal comma of CStr under pl-PL as well as the point.
 
 INSERT INTO queries_oem.cls_email (id, query) VALUES
 (1, 'SELECT id, klient_id, email FROM oem.email WHERE id = ?::integer'),
@@ -66,10 +67,10 @@ INSERT INTO queries_oem.cls_maszyna (id, query) VALUES
 (1, 'SELECT id, numer, nazwa, opis, wydluzenie_1, wydluzenie_2, grupa_maszyny_id, ilosc_kamieni
      FROM oem.maszyna WHERE id = ?::integer'),
 (2, 'INSERT INTO oem.maszyna (numer, nazwa, opis, wydluzenie_1, wydluzenie_2, grupa_maszyny_id, ilosc_kamieni)
-     VALUES (?::integer, ?, ?, ?::double precision, ?::double precision, NULLIF(?::integer, -1), ?::integer)
+     VALUES (?::integer, ?, ?, liczba(?::text), liczba(?::text), NULLIF(?::integer, -1), ?::integer)
      RETURNING id'),
 (3, 'WITH p (id, numer, nazwa, opis, wydluzenie_1, wydluzenie_2, grupa_maszyny_id, ilosc_kamieni) AS
-       (VALUES (?::integer, ?::integer, ?::text, ?::text, ?::double precision, ?::double precision,
+       (VALUES (?::integer, ?::integer, ?::text, ?::text, liczba(?::text), liczba(?::text),
                 NULLIF(?::integer, -1), ?::integer))
      UPDATE oem.maszyna t SET numer = p.numer, nazwa = p.nazwa, opis = p.opis, wydluzenie_1 = p.wydluzenie_1,
        wydluzenie_2 = p.wydluzenie_2, grupa_maszyny_id = p.grupa_maszyny_id, ilosc_kamieni = p.ilosc_kamieni
@@ -84,15 +85,15 @@ INSERT INTO queries_oem.cls_material (id, query) VALUES
      FROM oem.material WHERE id = ?::integer'),
 (2, 'INSERT INTO oem.material (gatunek_id, dostawca_id, data_utworzenia, wymiar, wytop, wytrzymalosc, wydluzenie,
        ilosc, cena, waluta_id)
-     VALUES (NULLIF(?::integer, -1), NULLIF(?::text, ''null'')::integer, ?::timestamp, ?::double precision, ?,
-       ?::double precision, ?::double precision, ?::double precision, ?::double precision,
+     VALUES (NULLIF(?::integer, -1), NULLIF(?::text, ''null'')::integer, ?::timestamp, liczba(?::text), ?,
+       liczba(?::text), liczba(?::text), liczba(?::text), liczba(?::text),
        NULLIF(?::text, ''null'')::integer)
      RETURNING id'),
 (3, 'WITH p (id, gatunek_id, dostawca_id, data_utworzenia, wymiar, wytop, wytrzymalosc, wydluzenie, ilosc, cena,
        waluta_id) AS
        (VALUES (?::integer, NULLIF(?::integer, -1), NULLIF(?::text, ''null'')::integer, ?::timestamp,
-                ?::double precision, ?::text, ?::double precision, ?::double precision, ?::double precision,
-                ?::double precision, NULLIF(?::text, ''null'')::integer))
+                liczba(?::text), ?::text, liczba(?::text), liczba(?::text), liczba(?::text),
+                liczba(?::text), NULLIF(?::text, ''null'')::integer))
      UPDATE oem.material t SET gatunek_id = p.gatunek_id, dostawca_id = p.dostawca_id,
        data_utworzenia = p.data_utworzenia, wymiar = p.wymiar, wytop = p.wytop, wytrzymalosc = p.wytrzymalosc,
        wydluzenie = p.wydluzenie, ilosc = p.ilosc, cena = p.cena, waluta_id = p.waluta_id
@@ -105,9 +106,9 @@ INSERT INTO queries_oem.cls_material (id, query) VALUES
 INSERT INTO queries_oem.cls_pakowanie (id, query) VALUES
 (1, 'SELECT id, nazwa, cena, waga FROM oem.pakowanie WHERE id = ?::integer'),
 (2, 'INSERT INTO oem.pakowanie (nazwa, cena, waga)
-     VALUES (?, NULLIF(?::text, '''')::double precision, NULLIF(?::text, '''')::double precision) RETURNING id'),
+     VALUES (?, liczba(NULLIF(?::text, '''')), liczba(NULLIF(?::text, ''''))) RETURNING id'),
 (3, 'WITH p (id, nazwa, cena, waga) AS
-       (VALUES (?::integer, ?::text, NULLIF(?::text, '''')::double precision, NULLIF(?::text, '''')::double precision))
+       (VALUES (?::integer, ?::text, liczba(NULLIF(?::text, '''')), liczba(NULLIF(?::text, ''''))))
      UPDATE oem.pakowanie t SET nazwa = p.nazwa, cena = p.cena, waga = p.waga FROM p WHERE t.id = p.id'),
 (4, 'DELETE FROM oem.pakowanie WHERE id = ?::integer'),
 (5, 'SELECT id, nazwa, cena, waga FROM oem.pakowanie ORDER BY nazwa, id');
@@ -203,12 +204,12 @@ INSERT INTO queries_oem.cls_wlasciwosci_mechaniczne (id, query) VALUES
 (1, 'SELECT id, swiadectwo_id, drut_id, sila, wytrzymalosc, procent FROM oem.wlasciwosci_mechaniczne
      WHERE id = ?::integer'),
 (2, 'INSERT INTO oem.wlasciwosci_mechaniczne (swiadectwo_id, drut_id, sila, wytrzymalosc, procent)
-     VALUES (NULLIF(?::integer, -1), NULLIF(?::integer, -1), NULLIF(?::text, '''')::double precision,
-       NULLIF(?::text, '''')::double precision, NULLIF(?::text, '''')::double precision)
+     VALUES (NULLIF(?::integer, -1), NULLIF(?::integer, -1), liczba(NULLIF(?::text, '''')),
+       liczba(NULLIF(?::text, '''')), liczba(NULLIF(?::text, '''')))
      RETURNING id'),
 (3, 'WITH p (id, swiadectwo_id, drut_id, sila, wytrzymalosc, procent) AS
-       (VALUES (?::integer, NULLIF(?::integer, -1), NULLIF(?::integer, -1), NULLIF(?::text, '''')::double precision,
-                NULLIF(?::text, '''')::double precision, NULLIF(?::text, '''')::double precision))
+       (VALUES (?::integer, NULLIF(?::integer, -1), NULLIF(?::integer, -1), liczba(NULLIF(?::text, '''')),
+                liczba(NULLIF(?::text, '''')), liczba(NULLIF(?::text, ''''))))
      UPDATE oem.wlasciwosci_mechaniczne t SET swiadectwo_id = p.swiadectwo_id, drut_id = p.drut_id, sila = p.sila,
        wytrzymalosc = p.wytrzymalosc, procent = p.procent
      FROM p WHERE t.id = p.id'),

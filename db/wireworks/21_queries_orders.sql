@@ -9,7 +9,9 @@
 -- the id first or in the middle, it names its values in a VALUES list (p) and updates FROM it.
 -- The classes keep "no value" as -1 in id fields (as the text "null" in the ids and dimensions of
 -- clsPozycjeSchematuProdukcji, as "" in the text fields of numbers) and turn NULL back into that
--- on load, so the texts store those markers as NULL.
+-- on load, so the texts store those markers as NULL; the prices of clsPozycjeOferty and
+-- clsPozycjeZlecenia start as "" and load NULL as "-1", and both are stored as NULL. Numbers held
+-- as text go through liczba() (10_query_store.sql), which takes a decimal comma as well as a point.
 -- clsSwiadectwo sends its dates as text through CStr; a Date left unset (Date.MinValue) gives the
 -- time-only text 00:00:00, stored as NULL, which loads as Date.MinValue again.
 
@@ -72,7 +74,7 @@ INSERT INTO queries_oem.cls_pozycje_oferty (id, query) VALUES
        wytrzymalosc_min, ilosc, jednostka_miary_id, uwagi, cena, rabat, wytrzymalosc_max, pakowanie_id,
        cena_opakowania, waluta_id, powierzony_material, magazyn_id, swiadectwo)
      VALUES (NULLIF(?::integer, -1), NULLIF(?::text, '''')::integer, NULLIF(?::integer, -1), ?, ?, ?, ?, ?, ?,
-       NULLIF(?::integer, -1), ?, NULLIF(?::text, '''')::double precision, ?::integer, ?, NULLIF(?::integer, -1),
+       NULLIF(?::integer, -1), ?, liczba(NULLIF(NULLIF(?::text, ''''), ''-1'')), ?::integer, ?, NULLIF(?::integer, -1),
        ?::boolean, NULLIF(?::integer, -1), ?::boolean, NULLIF(?::integer, -1), ?::boolean)
      RETURNING id'),
 -- The update sends stan_zlecenia after uwagi and the id between cena_opakowania and waluta_id.
@@ -81,7 +83,7 @@ INSERT INTO queries_oem.cls_pozycje_oferty (id, query) VALUES
             id, waluta_id, powierzony_material, magazyn_id, swiadectwo) AS
        (VALUES (NULLIF(?::integer, -1), NULLIF(?::text, '''')::integer, NULLIF(?::integer, -1), ?::text, ?::text,
                 ?::text, ?::text, ?::text, ?::text, NULLIF(?::integer, -1), ?::text, ?::text,
-                NULLIF(?::text, '''')::double precision, ?::integer, ?::text, NULLIF(?::integer, -1), ?::boolean,
+                liczba(NULLIF(NULLIF(?::text, ''''), ''-1'')), ?::integer, ?::text, NULLIF(?::integer, -1), ?::boolean,
                 ?::integer, NULLIF(?::integer, -1), ?::boolean, NULLIF(?::integer, -1), ?::boolean))
      UPDATE oem.pozycje_oferty t SET oferta_id = p.oferta_id, numer_pozycji = p.numer_pozycji,
        gatunek_id = p.gatunek_id, wymiar = p.wymiar, tol_dolna = p.tol_dolna, tol_gorna = p.tol_gorna,
@@ -143,7 +145,7 @@ INSERT INTO queries_oem.cls_pozycje_zlecenia (id, query) VALUES
        tol_gorna, wydluzenie, wytrzymalosc_min, ilosc, jednostka_miary_id, uwagi, stan_zlecenia, cena,
        wytrzymalosc_max, pakowanie_id, cena_opakowania, waluta_id, powierzony_material, magazyn_id)
      VALUES (NULLIF(?::integer, -1), NULLIF(?::text, '''')::integer, NULLIF(?::integer, -1), ?, ?::boolean, ?, ?, ?,
-       ?, ?, NULLIF(?::integer, -1), ?, ?, NULLIF(?::text, '''')::double precision, ?, NULLIF(?::integer, -1),
+       ?, ?, NULLIF(?::integer, -1), ?, ?, liczba(NULLIF(NULLIF(?::text, ''''), ''-1'')), ?, NULLIF(?::integer, -1),
        ?::boolean, NULLIF(?::integer, -1), ?::boolean, NULLIF(?::integer, -1))
      RETURNING id'),
 -- The update sends the id between cena_opakowania and waluta_id.
@@ -152,7 +154,7 @@ INSERT INTO queries_oem.cls_pozycje_zlecenia (id, query) VALUES
             cena_opakowania, id, waluta_id, powierzony_material, magazyn_id) AS
        (VALUES (NULLIF(?::integer, -1), NULLIF(?::text, '''')::integer, NULLIF(?::integer, -1), ?::text, ?::boolean,
                 ?::text, ?::text, ?::text, ?::text, ?::text, NULLIF(?::integer, -1), ?::text, ?::text,
-                NULLIF(?::text, '''')::double precision, ?::text, NULLIF(?::integer, -1), ?::boolean, ?::integer,
+                liczba(NULLIF(NULLIF(?::text, ''''), ''-1'')), ?::text, NULLIF(?::integer, -1), ?::boolean, ?::integer,
                 NULLIF(?::integer, -1), ?::boolean, NULLIF(?::integer, -1)))
      UPDATE oem.pozycje_zlecenia t SET zlecenie_id = p.zlecenie_id, numer_pozycji = p.numer_pozycji,
        gatunek_id = p.gatunek_id, wymiar = p.wymiar, swiadectwo = p.swiadectwo, tol_dolna = p.tol_dolna,
@@ -186,13 +188,13 @@ INSERT INTO queries_oem.cls_pozycje_schematu_produkcji (id, query) VALUES
 (2, 'INSERT INTO oem.pozycje_schematu_produkcji (schemat_produkcji_id, pracownik_id, pakowanie_id, wymiar_wejsciowy,
        wymiar_koncowy, uwagi, grupa_maszyny_id)
      VALUES (NULLIF(?::integer, -1), NULLIF(?::text, ''null'')::integer, NULLIF(?::text, ''null'')::integer,
-       NULLIF(?::text, ''null'')::double precision, NULLIF(?::text, ''null'')::double precision, ?,
+       liczba(NULLIF(?::text, ''null'')), liczba(NULLIF(?::text, ''null'')), ?,
        NULLIF(?::text, ''null'')::integer)
      RETURNING id'),
 (3, 'WITH p (id, schemat_produkcji_id, wymiar_wejsciowy, wymiar_koncowy, pracownik_id, pakowanie_id, uwagi,
             grupa_maszyny_id) AS
-       (VALUES (?::integer, NULLIF(?::integer, -1), NULLIF(?::text, ''null'')::double precision,
-                NULLIF(?::text, ''null'')::double precision, NULLIF(?::text, ''null'')::integer,
+       (VALUES (?::integer, NULLIF(?::integer, -1), liczba(NULLIF(?::text, ''null'')),
+                liczba(NULLIF(?::text, ''null'')), NULLIF(?::text, ''null'')::integer,
                 NULLIF(?::text, ''null'')::integer, ?::text, NULLIF(?::text, ''null'')::integer))
      UPDATE oem.pozycje_schematu_produkcji t SET schemat_produkcji_id = p.schemat_produkcji_id,
        wymiar_wejsciowy = p.wymiar_wejsciowy, wymiar_koncowy = p.wymiar_koncowy, pracownik_id = p.pracownik_id,
@@ -214,9 +216,9 @@ INSERT INTO queries_oem.cls_wysylka (id, query) VALUES
 INSERT INTO queries_oem.cls_pozycje_wysylki (id, query) VALUES
 (1, 'SELECT id, wysylka_id, pozycje_zlecenia_id, ilosc FROM oem.pozycje_wysylki WHERE id = ?::integer'),
 (2, 'INSERT INTO oem.pozycje_wysylki (wysylka_id, pozycje_zlecenia_id, ilosc)
-     VALUES (NULLIF(?::integer, -1), NULLIF(?::integer, -1), NULLIF(?::text, '''')::double precision) RETURNING id'),
+     VALUES (NULLIF(?::integer, -1), NULLIF(?::integer, -1), liczba(NULLIF(?::text, ''''))) RETURNING id'),
 (3, 'WITH p (id, wysylka_id, pozycje_zlecenia_id, ilosc) AS
-       (VALUES (?::integer, NULLIF(?::integer, -1), NULLIF(?::integer, -1), NULLIF(?::text, '''')::double precision))
+       (VALUES (?::integer, NULLIF(?::integer, -1), NULLIF(?::integer, -1), liczba(NULLIF(?::text, ''''))))
      UPDATE oem.pozycje_wysylki t SET wysylka_id = p.wysylka_id, pozycje_zlecenia_id = p.pozycje_zlecenia_id,
        ilosc = p.ilosc
      FROM p WHERE t.id = p.id'),
@@ -226,10 +228,10 @@ INSERT INTO queries_oem.cls_paczki_wysylki (id, query) VALUES
 (1, 'SELECT id, wysylka_id, waga, numer_listu_przewozowego, firma_kurierska_id FROM oem.paczki_wysylki
      WHERE id = ?::integer'),
 (2, 'INSERT INTO oem.paczki_wysylki (wysylka_id, waga, numer_listu_przewozowego, firma_kurierska_id)
-     VALUES (NULLIF(?::integer, -1), NULLIF(?::text, '''')::double precision, ?, NULLIF(?::integer, -1))
+     VALUES (NULLIF(?::integer, -1), liczba(NULLIF(?::text, '''')), ?, NULLIF(?::integer, -1))
      RETURNING id'),
 (3, 'WITH p (id, wysylka_id, waga, numer_listu_przewozowego, firma_kurierska_id) AS
-       (VALUES (?::integer, NULLIF(?::integer, -1), NULLIF(?::text, '''')::double precision, ?::text,
+       (VALUES (?::integer, NULLIF(?::integer, -1), liczba(NULLIF(?::text, '''')), ?::text,
                 NULLIF(?::integer, -1)))
      UPDATE oem.paczki_wysylki t SET wysylka_id = p.wysylka_id, waga = p.waga,
        numer_listu_przewozowego = p.numer_listu_przewozowego, firma_kurierska_id = p.firma_kurierska_id
@@ -248,18 +250,18 @@ INSERT INTO queries_oem.cls_swiadectwo (id, query) VALUES
        data_zamowienia, gatunek_id, wytop, norma_wykonania, pakowanie_id, wymiar, tol_dolna, tol_gorna, waga,
        ilosc_sztuk, data_wydruku)
      VALUES (NULLIF(?::integer, -1), ?, NULLIF(?::integer, -1), ?, ?, NULLIF(?::text, ''00:00:00'')::timestamp,
-       NULLIF(?::integer, -1), ?, ?, NULLIF(?::integer, -1), NULLIF(?::text, '''')::double precision,
-       NULLIF(?::text, '''')::double precision, NULLIF(?::text, '''')::double precision,
-       NULLIF(?::text, '''')::double precision, ?::integer, NULLIF(?::text, ''00:00:00'')::timestamp)
+       NULLIF(?::integer, -1), ?, ?, NULLIF(?::integer, -1), liczba(NULLIF(?::text, '''')),
+       liczba(NULLIF(?::text, '''')), liczba(NULLIF(?::text, '''')),
+       liczba(NULLIF(?::text, '''')), ?::integer, NULLIF(?::text, ''00:00:00'')::timestamp)
      RETURNING id'),
 (3, 'WITH p (id, paczki_wysylki_id, numer_zlecenia, klient_id, nr_zamowienia_klienta, numer_faktury, data_zamowienia,
             gatunek_id, wytop, norma_wykonania, pakowanie_id, wymiar, tol_dolna, tol_gorna, waga, ilosc_sztuk,
             data_wydruku) AS
        (VALUES (?::integer, NULLIF(?::integer, -1), ?::text, NULLIF(?::integer, -1), ?::text, ?::text,
                 NULLIF(?::text, ''00:00:00'')::timestamp, NULLIF(?::integer, -1), ?::text, ?::text,
-                NULLIF(?::integer, -1), NULLIF(?::text, '''')::double precision,
-                NULLIF(?::text, '''')::double precision, NULLIF(?::text, '''')::double precision,
-                NULLIF(?::text, '''')::double precision, ?::integer, NULLIF(?::text, ''00:00:00'')::timestamp))
+                NULLIF(?::integer, -1), liczba(NULLIF(?::text, '''')),
+                liczba(NULLIF(?::text, '''')), liczba(NULLIF(?::text, '''')),
+                liczba(NULLIF(?::text, '''')), ?::integer, NULLIF(?::text, ''00:00:00'')::timestamp))
      UPDATE oem.swiadectwo t SET paczki_wysylki_id = p.paczki_wysylki_id, numer_zlecenia = p.numer_zlecenia,
        klient_id = p.klient_id, nr_zamowienia_klienta = p.nr_zamowienia_klienta, numer_faktury = p.numer_faktury,
        data_zamowienia = p.data_zamowienia, gatunek_id = p.gatunek_id, wytop = p.wytop,
@@ -272,9 +274,9 @@ INSERT INTO queries_oem.cls_swiadectwo (id, query) VALUES
 INSERT INTO queries_oem.cls_swiadectwo_sklad_chemiczny (id, query) VALUES
 (1, 'SELECT id, swiadectwo_id, pierwiastek_id, wartosc FROM oem.swiadectwo_sklad_chemiczny WHERE id = ?::integer'),
 (2, 'INSERT INTO oem.swiadectwo_sklad_chemiczny (swiadectwo_id, pierwiastek_id, wartosc)
-     VALUES (NULLIF(?::integer, -1), NULLIF(?::integer, -1), NULLIF(?::text, '''')::double precision) RETURNING id'),
+     VALUES (NULLIF(?::integer, -1), NULLIF(?::integer, -1), liczba(NULLIF(?::text, ''''))) RETURNING id'),
 (3, 'WITH p (id, swiadectwo_id, pierwiastek_id, wartosc) AS
-       (VALUES (?::integer, NULLIF(?::integer, -1), NULLIF(?::integer, -1), NULLIF(?::text, '''')::double precision))
+       (VALUES (?::integer, NULLIF(?::integer, -1), NULLIF(?::integer, -1), liczba(NULLIF(?::text, ''''))))
      UPDATE oem.swiadectwo_sklad_chemiczny t SET swiadectwo_id = p.swiadectwo_id, pierwiastek_id = p.pierwiastek_id,
        wartosc = p.wartosc
      FROM p WHERE t.id = p.id'),

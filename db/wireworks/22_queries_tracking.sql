@@ -7,9 +7,12 @@
 -- id first, so they name their values in a VALUES list (p) and update FROM it.
 -- The classes keep "no value" as -1 in id fields, and in number fields held as text as the marker
 -- they start with and load NULL back into ("" in clsTrDrut, clsTrSchemat, clsTrRodzic; "-1" in
--- clsTrMaterialProdukcyjny; "null" in clsTrPozycjeSchematu; "null" or "" in clsTrKontrola), so the
--- texts store those markers as NULL. A change date held as text (DataZmiany) arrives as NULL or
--- quoted ('...'), and loads as text, yyyy-mm-dd hh:mi:ss.
+-- clsTrMaterialProdukcyjny; "null" in clsTrPozycjeSchematu; "null", "" or "-1" in clsTrKontrola), so
+-- the texts store those markers as NULL; numbers held as text go through liczba()
+-- (10_query_store.sql), which takes a decimal comma as well as a point. A date sent as text through
+-- CStr and left unset (Date.MinValue) gives 00:00:00, stored as NULL (clsTrZlecenie,
+-- clsTrMaterialProdukcyjny). A change date held as text (DataZmiany) arrives as NULL or quoted
+-- ('...'), and loads as text, yyyy-mm-dd hh:mi:ss.
 
 INSERT INTO queries_tracking.cls_drut (id, query) VALUES
 (1, 'SELECT id, data_utworzenia, pozycje_schematu_id, pracownik_id, maszyna_id, pakowanie_id, wymiar_min,
@@ -18,13 +21,13 @@ INSERT INTO queries_tracking.cls_drut (id, query) VALUES
 (2, 'INSERT INTO tracking.drut (data_utworzenia, pozycje_schematu_id, pracownik_id, maszyna_id, pakowanie_id,
        wymiar_min, wymiar_max, uwagi, opcja_id, parametr_maszyny)
      VALUES (?::timestamp, NULLIF(?::integer, -1), NULLIF(?::integer, -1), NULLIF(?::integer, -1),
-       NULLIF(?::integer, -1), NULLIF(?::text, '''')::double precision, NULLIF(?::text, '''')::double precision,
-       ?, NULLIF(?::integer, -1), NULLIF(?::text, '''')::double precision) RETURNING id'),
+       NULLIF(?::integer, -1), liczba(NULLIF(?::text, '''')), liczba(NULLIF(?::text, '''')),
+       ?, NULLIF(?::integer, -1), liczba(NULLIF(?::text, ''''))) RETURNING id'),
 (3, 'WITH p (id, data_utworzenia, pozycje_schematu_id, pracownik_id, maszyna_id, pakowanie_id, wymiar_min,
        wymiar_max, uwagi, opcja_id, parametr_maszyny) AS
        (VALUES (?::integer, ?::timestamp, NULLIF(?::integer, -1), NULLIF(?::integer, -1), NULLIF(?::integer, -1),
-         NULLIF(?::integer, -1), NULLIF(?::text, '''')::double precision, NULLIF(?::text, '''')::double precision,
-         ?::text, NULLIF(?::integer, -1), NULLIF(?::text, '''')::double precision))
+         NULLIF(?::integer, -1), liczba(NULLIF(?::text, '''')), liczba(NULLIF(?::text, '''')),
+         ?::text, NULLIF(?::integer, -1), liczba(NULLIF(?::text, ''''))))
      UPDATE tracking.drut t SET data_utworzenia = p.data_utworzenia, pozycje_schematu_id = p.pozycje_schematu_id,
        pracownik_id = p.pracownik_id, maszyna_id = p.maszyna_id, pakowanie_id = p.pakowanie_id,
        wymiar_min = p.wymiar_min, wymiar_max = p.wymiar_max, uwagi = p.uwagi, opcja_id = p.opcja_id,
@@ -39,22 +42,24 @@ INSERT INTO queries_tracking.cls_kontrola (id, query) VALUES
 (2, 'INSERT INTO tracking.kontrola (drut_id, wymiar_min, wymiar_max, ilosc, pracownik_id, pakowanie_id, opcja_id,
        data_utworzenia, uwagi, zwick_ustawienie_id, zwick_pomiar, zwick_sila, zwick_procent_wydluzenia,
        zwick_wytrzymalosc, kto_zatwierdzil_pracownik_id)
-     VALUES (NULLIF(?::integer, -1), NULLIF(NULLIF(?::text, ''null''), '''')::double precision,
-       NULLIF(NULLIF(?::text, ''null''), '''')::double precision, NULLIF(NULLIF(?::text, ''null''), '''')::double precision,
+     VALUES (NULLIF(?::integer, -1), liczba(NULLIF(NULLIF(NULLIF(?::text, ''null''), ''''), ''-1'')),
+       liczba(NULLIF(NULLIF(NULLIF(?::text, ''null''), ''''), ''-1'')),
+       liczba(NULLIF(NULLIF(NULLIF(?::text, ''null''), ''''), ''-1'')),
        NULLIF(?::integer, -1), NULLIF(NULLIF(?::text, ''null''), '''')::integer, NULLIF(?::integer, -1),
        ?::timestamp, ?, NULLIF(NULLIF(?::text, ''null''), '''')::integer,
-       NULLIF(NULLIF(?::text, ''null''), '''')::double precision, NULLIF(NULLIF(?::text, ''null''), '''')::double precision,
-       NULLIF(NULLIF(?::text, ''null''), '''')::double precision, NULLIF(NULLIF(?::text, ''null''), '''')::double precision,
+       liczba(NULLIF(NULLIF(?::text, ''null''), '''')), liczba(NULLIF(NULLIF(?::text, ''null''), '''')),
+       liczba(NULLIF(NULLIF(?::text, ''null''), '''')), liczba(NULLIF(NULLIF(?::text, ''null''), '''')),
        NULLIF(NULLIF(?::text, ''null''), '''')::integer) RETURNING id'),
 (3, 'WITH p (id, drut_id, wymiar_min, wymiar_max, ilosc, pracownik_id, pakowanie_id, opcja_id, data_utworzenia,
        uwagi, zwick_ustawienie_id, zwick_pomiar, zwick_sila, zwick_procent_wydluzenia, zwick_wytrzymalosc,
        kto_zatwierdzil_pracownik_id) AS
-       (VALUES (?::integer, NULLIF(?::integer, -1), NULLIF(NULLIF(?::text, ''null''), '''')::double precision,
-         NULLIF(NULLIF(?::text, ''null''), '''')::double precision, NULLIF(NULLIF(?::text, ''null''), '''')::double precision,
+       (VALUES (?::integer, NULLIF(?::integer, -1), liczba(NULLIF(NULLIF(NULLIF(?::text, ''null''), ''''), ''-1'')),
+         liczba(NULLIF(NULLIF(NULLIF(?::text, ''null''), ''''), ''-1'')),
+         liczba(NULLIF(NULLIF(NULLIF(?::text, ''null''), ''''), ''-1'')),
          NULLIF(?::integer, -1), NULLIF(NULLIF(?::text, ''null''), '''')::integer, NULLIF(?::integer, -1),
          ?::timestamp, ?::text, NULLIF(NULLIF(?::text, ''null''), '''')::integer,
-         NULLIF(NULLIF(?::text, ''null''), '''')::double precision, NULLIF(NULLIF(?::text, ''null''), '''')::double precision,
-         NULLIF(NULLIF(?::text, ''null''), '''')::double precision, NULLIF(NULLIF(?::text, ''null''), '''')::double precision,
+         liczba(NULLIF(NULLIF(?::text, ''null''), '''')), liczba(NULLIF(NULLIF(?::text, ''null''), '''')),
+         liczba(NULLIF(NULLIF(?::text, ''null''), '''')), liczba(NULLIF(NULLIF(?::text, ''null''), '''')),
          NULLIF(NULLIF(?::text, ''null''), '''')::integer))
      UPDATE tracking.kontrola t SET drut_id = p.drut_id, wymiar_min = p.wymiar_min, wymiar_max = p.wymiar_max,
        ilosc = p.ilosc, pracownik_id = p.pracownik_id, pakowanie_id = p.pakowanie_id, opcja_id = p.opcja_id,
@@ -80,14 +85,16 @@ INSERT INTO queries_tracking.cls_material_produkcyjny (id, query) VALUES
      FROM tracking.material_produkcyjny WHERE id = ?::integer'),
 (2, 'INSERT INTO tracking.material_produkcyjny (schemat_id, wymiar_min, wymiar_max, ilosc, pracownik_id,
        pakowanie_id, material_id, data_utworzenia, wytrzymalosc)
-     VALUES (NULLIF(?::integer, -1), NULLIF(?::text, ''-1'')::double precision, NULLIF(?::text, ''-1'')::double precision,
-       NULLIF(?::text, ''-1'')::double precision, NULLIF(?::integer, -1), NULLIF(?::integer, -1),
-       NULLIF(?::integer, -1), ?::timestamp, NULLIF(?::text, ''-1'')::double precision) RETURNING id'),
+     VALUES (NULLIF(?::integer, -1), liczba(NULLIF(?::text, ''-1'')), liczba(NULLIF(?::text, ''-1'')),
+       liczba(NULLIF(?::text, ''-1'')), NULLIF(?::integer, -1), NULLIF(?::integer, -1),
+       NULLIF(?::integer, -1), NULLIF(?::text, ''00:00:00'')::timestamp, liczba(NULLIF(?::text, ''-1'')))
+     RETURNING id'),
 (3, 'WITH p (id, schemat_id, wymiar_min, wymiar_max, ilosc, pracownik_id, pakowanie_id, material_id,
        data_utworzenia, wytrzymalosc) AS
-       (VALUES (?::integer, NULLIF(?::integer, -1), NULLIF(?::text, ''-1'')::double precision,
-         NULLIF(?::text, ''-1'')::double precision, NULLIF(?::text, ''-1'')::double precision, NULLIF(?::integer, -1),
-         NULLIF(?::integer, -1), NULLIF(?::integer, -1), ?::timestamp, NULLIF(?::text, ''-1'')::double precision))
+       (VALUES (?::integer, NULLIF(?::integer, -1), liczba(NULLIF(?::text, ''-1'')),
+         liczba(NULLIF(?::text, ''-1'')), liczba(NULLIF(?::text, ''-1'')), NULLIF(?::integer, -1),
+         NULLIF(?::integer, -1), NULLIF(?::integer, -1), NULLIF(?::text, ''00:00:00'')::timestamp,
+         liczba(NULLIF(?::text, ''-1''))))
      UPDATE tracking.material_produkcyjny t SET schemat_id = p.schemat_id, wymiar_min = p.wymiar_min,
        wymiar_max = p.wymiar_max, ilosc = p.ilosc, pracownik_id = p.pracownik_id, pakowanie_id = p.pakowanie_id,
        material_id = p.material_id, data_utworzenia = p.data_utworzenia, wytrzymalosc = p.wytrzymalosc
@@ -135,12 +142,12 @@ INSERT INTO queries_tracking.cls_pozycje_schematu (id, query) VALUES
 (2, 'INSERT INTO tracking.pozycje_schematu (schemat_id, pracownik_id, pakowanie_id, wymiar_wejsciowy, wymiar_koncowy,
        uwagi, grupa_maszyny_id, opcja_pozycji_schematu_id, status_id)
      VALUES (NULLIF(?::integer, -1), NULLIF(?::text, ''null'')::integer, NULLIF(?::text, ''null'')::integer,
-       NULLIF(?::text, ''null'')::double precision, NULLIF(?::text, ''null'')::double precision, ?,
+       liczba(NULLIF(?::text, ''null'')), liczba(NULLIF(?::text, ''null'')), ?,
        NULLIF(?::text, ''null'')::integer, NULLIF(?::integer, -1), NULLIF(?::integer, -1)) RETURNING id'),
 (3, 'WITH p (id, schemat_id, wymiar_wejsciowy, wymiar_koncowy, pracownik_id, pakowanie_id, uwagi, grupa_maszyny_id,
        opcja_pozycji_schematu_id, status_id) AS
-       (VALUES (?::integer, NULLIF(?::integer, -1), NULLIF(?::text, ''null'')::double precision,
-         NULLIF(?::text, ''null'')::double precision, NULLIF(?::text, ''null'')::integer,
+       (VALUES (?::integer, NULLIF(?::integer, -1), liczba(NULLIF(?::text, ''null'')),
+         liczba(NULLIF(?::text, ''null'')), NULLIF(?::text, ''null'')::integer,
          NULLIF(?::text, ''null'')::integer, ?::text, NULLIF(?::text, ''null'')::integer, NULLIF(?::integer, -1),
          NULLIF(?::integer, -1)))
      UPDATE tracking.pozycje_schematu t SET schemat_id = p.schemat_id, wymiar_wejsciowy = p.wymiar_wejsciowy,
@@ -181,11 +188,11 @@ INSERT INTO queries_tracking.cls_pozycje_zlecenia (id, query) VALUES
 INSERT INTO queries_tracking.cls_rodzic (id, query) VALUES
 (1, 'SELECT id, drut_id, drut_rodzic_id, wyzn_material_produkcyjny, waga FROM tracking.rodzic WHERE id = ?::integer'),
 (2, 'INSERT INTO tracking.rodzic (drut_id, drut_rodzic_id, wyzn_material_produkcyjny, waga)
-     VALUES (NULLIF(?::integer, -1), NULLIF(?::integer, -1), ?::boolean, NULLIF(?::text, '''')::double precision)
+     VALUES (NULLIF(?::integer, -1), NULLIF(?::integer, -1), ?::boolean, liczba(NULLIF(?::text, '''')))
      RETURNING id'),
 (3, 'WITH p (id, drut_id, drut_rodzic_id, wyzn_material_produkcyjny, waga) AS
        (VALUES (?::integer, NULLIF(?::integer, -1), NULLIF(?::integer, -1), ?::boolean,
-         NULLIF(?::text, '''')::double precision))
+         liczba(NULLIF(?::text, ''''))))
      UPDATE tracking.rodzic t SET drut_id = p.drut_id, drut_rodzic_id = p.drut_rodzic_id,
        wyzn_material_produkcyjny = p.wyzn_material_produkcyjny, waga = p.waga FROM p WHERE t.id = p.id'),
 (4, 'DELETE FROM tracking.rodzic WHERE id = ?::integer');
@@ -196,12 +203,12 @@ INSERT INTO queries_tracking.cls_schemat (id, query) VALUES
      FROM tracking.schemat WHERE id = ?::integer'),
 (2, 'INSERT INTO tracking.schemat (pozycje_zlecenia_id, pracownik_id, data_utworzenia, uwagi, ilosc,
        pracownik_zmiany_id, data_zmiany)
-     VALUES (NULLIF(?::integer, -1), NULLIF(?::integer, -1), ?::timestamp, ?, NULLIF(?::text, '''')::double precision,
+     VALUES (NULLIF(?::integer, -1), NULLIF(?::integer, -1), ?::timestamp, ?, liczba(NULLIF(?::text, '''')),
        NULLIF(?::integer, -1), NULLIF(btrim(?::text, chr(39)), ''NULL'')::timestamp) RETURNING id'),
 (3, 'WITH p (id, pozycje_zlecenia_id, pracownik_id, data_utworzenia, uwagi, ilosc, pracownik_zmiany_id,
        data_zmiany) AS
        (VALUES (?::integer, NULLIF(?::integer, -1), NULLIF(?::integer, -1), ?::timestamp, ?::text,
-         NULLIF(?::text, '''')::double precision, NULLIF(?::integer, -1),
+         liczba(NULLIF(?::text, '''')), NULLIF(?::integer, -1),
          NULLIF(btrim(?::text, chr(39)), ''NULL'')::timestamp))
      UPDATE tracking.schemat t SET pozycje_zlecenia_id = p.pozycje_zlecenia_id, pracownik_id = p.pracownik_id,
        data_utworzenia = p.data_utworzenia, uwagi = p.uwagi, ilosc = p.ilosc,
@@ -213,11 +220,13 @@ INSERT INTO queries_tracking.cls_zlecenie (id, query) VALUES
        to_char(data_zmiany, ''YYYY-MM-DD HH24:MI:SS'') AS data_zmiany
      FROM tracking.zlecenie WHERE id = ?::integer'),
 (2, 'INSERT INTO tracking.zlecenie (oem_id, numer, termin, klient_id, uwagi, data_zamowienia, status_id, data_zmiany)
-     VALUES (NULLIF(?::integer, -1), ?, ?::timestamp, NULLIF(?::integer, -1), ?, ?::timestamp, NULLIF(?::integer, -1),
+     VALUES (NULLIF(?::integer, -1), ?, NULLIF(?::text, ''00:00:00'')::timestamp, NULLIF(?::integer, -1), ?,
+       NULLIF(?::text, ''00:00:00'')::timestamp, NULLIF(?::integer, -1),
        NULLIF(btrim(?::text, chr(39)), ''NULL'')::timestamp) RETURNING id'),
 (3, 'WITH p (id, oem_id, numer, termin, klient_id, uwagi, data_zamowienia, status_id, data_zmiany) AS
-       (VALUES (?::integer, NULLIF(?::integer, -1), ?::text, ?::timestamp, NULLIF(?::integer, -1), ?::text,
-         ?::timestamp, NULLIF(?::integer, -1), NULLIF(btrim(?::text, chr(39)), ''NULL'')::timestamp))
+       (VALUES (?::integer, NULLIF(?::integer, -1), ?::text, NULLIF(?::text, ''00:00:00'')::timestamp,
+         NULLIF(?::integer, -1), ?::text, NULLIF(?::text, ''00:00:00'')::timestamp, NULLIF(?::integer, -1),
+         NULLIF(btrim(?::text, chr(39)), ''NULL'')::timestamp))
      UPDATE tracking.zlecenie t SET oem_id = p.oem_id, numer = p.numer, termin = p.termin, klient_id = p.klient_id,
        uwagi = p.uwagi, data_zamowienia = p.data_zamowienia, status_id = p.status_id, data_zmiany = p.data_zmiany
      FROM p WHERE t.id = p.id'),
