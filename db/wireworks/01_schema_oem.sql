@@ -314,10 +314,9 @@ CREATE TABLE oem.zlecenie (
     domyslna_forma_platnosci_id integer REFERENCES oem.forma_platnosci
 );
 
--- PozycjaZleceniaMap (oem) draws its ids from oem.schemat_id_seq.
-CREATE SEQUENCE oem.schemat_id_seq;
+CREATE SEQUENCE oem.pozycje_zlecenia_id_seq;
 CREATE TABLE oem.pozycje_zlecenia (
-    id integer PRIMARY KEY DEFAULT nextval('oem.schemat_id_seq'),
+    id integer PRIMARY KEY DEFAULT nextval('oem.pozycje_zlecenia_id_seq'),
     numer_pozycji integer,
     wymiar text,
     swiadectwo boolean,
@@ -368,9 +367,8 @@ CREATE TABLE oem.oferta (
     zlecenie_id integer REFERENCES oem.zlecenie
 );
 
--- PozycjaOfertyMap draws its ids from oem.pozycje_zlecenia_id_seq.
+-- PozycjaOfertyMap draws its ids from oem.pozycje_zlecenia_id_seq, the sequence of the order lines.
 -- stan_zlecenia: LorraBex only (clsPozycjeOferty's update sends p_stan_zlecenia).
-CREATE SEQUENCE oem.pozycje_zlecenia_id_seq;
 CREATE TABLE oem.pozycje_oferty (
     id integer PRIMARY KEY DEFAULT nextval('oem.pozycje_zlecenia_id_seq'),
     numer_pozycji integer,

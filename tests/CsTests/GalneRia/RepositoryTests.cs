@@ -9,6 +9,7 @@ using GalneRia.Specification.GeneralSpecifications;
 using GalneRia.Specification.OemSpecifications;
 using GalneRia.Specification.SupplyOrders;
 using Xunit;
+using OemPozycjaZlecenia = GalneRia.Entities.OEM.PozycjaZlecenia;
 
 namespace CsTests.GalneRia
 {
@@ -153,6 +154,7 @@ namespace CsTests.GalneRia
             var norma = new Norma { Nazwa = Unique("N") };
             var grade = new Gatunek { Nazwa = Unique("G") };
             grade.AddNormaAsoc(norma);
+            Assert.Equal(norma.Nazwa + ", ", new NormaGatunekAsoc { Norma = norma }.ToString());
             grade.NormaAsocList[0].AddTolerancjaSrednicy(new NormaGatunekTolerancjaSrednicy { SrednicaMinimalna = 1m, SrednicaMaksymalna = 2m, TolerancjaDolna = -0.02m, TolerancjaGorna = 0.03m });
             grade.NormaAsocList[0].AddZakresWytrzymalosci(new[] { new NormaGatunekZakresWytrzymalosci { SrednicaMinimalna = 1m, SrednicaMaksymalna = 2m, WytrzymaloscMinimalna = 500m, WytrzymaloscMaksymalna = 700m } });
 
@@ -240,6 +242,25 @@ namespace CsTests.GalneRia
                 var loaded = new Repository<ProductType>(uow).GetEntityMatching(new IdSpecification<ProductType>(type.Id));
                 Assert.Equal(new[] { kept.Name }, loaded.Products.Select(p => p.Name));
                 new Repository<ProductType>(uow).Delete(loaded);
+            });
+        }
+
+        [Fact]
+        public void PozycjaZlecenia_TakesItsIdFromTheSequenceOfItsTable()
+        {
+            // A line inserted by LorraBex takes the table's default id; one saved here comes next.
+            var pozycja = new OemPozycjaZlecenia { Wymiar = Unique("W") };
+            int inserted = 0;
+            InUnitOfWork(uow =>
+            {
+                inserted = Convert.ToInt32(uow.Session.CreateSQLQuery("INSERT INTO oem.pozycje_zlecenia DEFAULT VALUES RETURNING id").UniqueResult());
+                new Repository<OemPozycjaZlecenia>(uow).Add(pozycja);
+            });
+            Assert.True(pozycja.Id > inserted);
+            InUnitOfWork(uow =>
+            {
+                new Repository<OemPozycjaZlecenia>(uow).Delete(pozycja);
+                uow.Session.CreateSQLQuery("DELETE FROM oem.pozycje_zlecenia WHERE id = " + inserted).ExecuteUpdate();
             });
         }
 

@@ -22,12 +22,11 @@ namespace GalneRia.Entities.OEM
 
         public override string ToString()
         {
-            // Returns empty only when both sides are null; with only one set, the other side
-            // throws.
+            // Returns empty when both sides are null; with only one set, the other side is left out.
             if (Norma == null && Gatunek == null)
                 return string.Empty;
 
-            return Norma.ToString() + ", " + Gatunek.NazwaAng;
+            return Norma?.ToString() + ", " + Gatunek?.NazwaAng;
         }
 
         public virtual void AddTolerancjaSrednicy(NormaGatunekTolerancjaSrednicy tolerancjaSrednicy)

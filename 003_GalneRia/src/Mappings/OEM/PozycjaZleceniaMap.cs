@@ -14,7 +14,7 @@ namespace GalneRia.Mappings.OEM
             // and uses identity columns elsewhere.
             Id(x => x.Id)
                 .GeneratedBy
-                .Native("schemat_id_seq");
+                .Native("pozycje_zlecenia_id_seq");
 
             // Properties mapped without Column use the property name as the column name, so
             // renaming such a property renames the column it expects.
