@@ -72,6 +72,7 @@ Public Class clsEmail
                     mvarKlientId = IIf(IsDBNull(ldtr.Item("klient_id")), -1, ldtr.Item("klient_id"))
                 Loop
             End If
+            ldtr.Close()
         End If
     End Sub
 
@@ -104,6 +105,7 @@ Public Class clsEmail
                     ldtr = .ExecuteQuery()
                 End With
             End If
+            ldtr.Close()
         End If
     End Sub
 
@@ -118,6 +120,7 @@ Public Class clsEmail
                 .AddParameter("p_id_email", mvarId)
                 ldtr = .ExecuteQuery()
             End With
+            ldtr.Close()
         End If
     End Sub
 
@@ -138,6 +141,7 @@ Public Class clsEmail
                 ld.Load(ldtr)
                 Return ld
             End If
+            ldtr.Close()
         End If
         Return Nothing
     End Function

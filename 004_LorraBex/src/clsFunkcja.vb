@@ -76,6 +76,7 @@ Public Class clsFunkcja
 
                 Loop
             End If
+            ldtr.Close()
         End If
 
     End Sub
@@ -115,6 +116,7 @@ Public Class clsFunkcja
 
                 End With
             End If
+            ldtr.Close()
         End If
     End Sub
 
@@ -133,6 +135,7 @@ Public Class clsFunkcja
                 .AddParameter("p_id_funkcja", mvarId)
                 ldtr = .ExecuteQuery
             End With
+            ldtr.Close()
         End If
     End Sub
 
@@ -155,6 +158,7 @@ Public Class clsFunkcja
                 ld.Load(ldtr)
                 Return ld
             End If
+            ldtr.Close()
         End If
         Return Nothing
     End Function

@@ -120,6 +120,7 @@ Public Class clsGatunek
 
 				Loop
 			End If
+			ldtr.Close()
 		End If
 
 	End Sub
@@ -168,6 +169,7 @@ Public Class clsGatunek
 
 				End With
 			End If
+			ldtr.Close()
 		End If
 	End Sub
 
@@ -183,6 +185,7 @@ Public Class clsGatunek
 				.AddParameter("p_id_gatunek", mvarId)
 				ldtr = .ExecuteQuery
 			End With
+			ldtr.Close()
 		End If
 	End Sub
 
@@ -204,6 +207,7 @@ Public Class clsGatunek
 				ld.Load(ldtr)
 				Return ld
 			End If
+			ldtr.Close()
 		End If
 		Return Nothing
 	End Function

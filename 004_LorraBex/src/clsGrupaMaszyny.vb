@@ -53,6 +53,7 @@ Public Class clsGrupaMaszyny
 					mvarNazwa = IIf(IsDBNull(ldtr.Item("nazwa")), String.Empty, ldtr.Item("nazwa"))
 				Loop
 			End If
+			ldtr.Close()
 		End If
 
 	End Sub
@@ -82,6 +83,7 @@ Public Class clsGrupaMaszyny
 					ldtr = .ExecuteQuery
 				End With
 			End If
+			ldtr.Close()
 		End If
 	End Sub
 
@@ -93,6 +95,7 @@ Public Class clsGrupaMaszyny
                 .AddParameter("p_id_grupa_maszyny", mvarId)
 				ldtr = .ExecuteQuery
 			End With
+			ldtr.Close()
 		End If
 	End Sub
 
@@ -111,6 +114,7 @@ Public Class clsGrupaMaszyny
 				ld.Load(ldtr)
 				Return ld
 			End If
+			ldtr.Close()
 		End If
 		Return Nothing
 	End Function

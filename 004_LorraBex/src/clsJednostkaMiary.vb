@@ -72,6 +72,7 @@ Public Class clsJednostkaMiary
 
                 Loop
             End If
+            ldtr.Close()
         End If
 
     End Sub
@@ -111,6 +112,7 @@ Public Class clsJednostkaMiary
 
                 End With
             End If
+            ldtr.Close()
         End If
     End Sub
 
@@ -129,6 +131,7 @@ Public Class clsJednostkaMiary
                 .AddParameter("p_id_jednostka_miary", mvarId)
                 ldtr = .ExecuteQuery
             End With
+            ldtr.Close()
         End If
     End Sub
 
@@ -150,6 +153,7 @@ Public Class clsJednostkaMiary
                 ld.Load(ldtr)
                 Return ld
             End If
+            ldtr.Close()
         End If
         Return Nothing
     End Function

@@ -265,6 +265,7 @@ Public Class clsKlient
 
                 Loop
             End If
+            lvarDrZamowienie.Close()
         End If
 
     End Sub
@@ -338,6 +339,7 @@ Public Class clsKlient
                     lvarDrContact = .ExecuteQuery()
                 End With
             End If
+            lvarDrContact.Close()
         End If
 
     End Sub
@@ -358,6 +360,7 @@ Public Class clsKlient
                 .AddParameter("p_id_klient", mvarId)
                 lvarDrContact = .ExecuteQuery()
             End With
+            lvarDrContact.Close()
 
         End If
 
@@ -386,6 +389,7 @@ Public Class clsKlient
                 lvarDataTable.Load(lvarDrContact)
 
             End If
+            lvarDrContact.Close()
 
         End If
 
@@ -414,6 +418,7 @@ Public Class clsKlient
                 lvarDtOsoby = New DataTable
                 lvarDtOsoby.Load(lvarDrKlient)
             End If
+            lvarDrKlient.Close()
 
         End If
 

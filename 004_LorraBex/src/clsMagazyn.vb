@@ -73,6 +73,7 @@ Public Class clsMagazyn
 
                 Loop
             End If
+            lvarDradres_wysylki.Close()
         End If
 
     End Sub
@@ -114,6 +115,7 @@ Public Class clsMagazyn
                     lvarDrContact = .ExecuteQuery()
                 End With
             End If
+            lvarDrContact.Close()
         End If
 
     End Sub
@@ -133,6 +135,7 @@ Public Class clsMagazyn
                 .AddParameter("p_id_magazyn", mvarId)
                 lvarDrContact = .ExecuteQuery()
             End With
+            lvarDrContact.Close()
 
         End If
 
@@ -163,6 +166,7 @@ Public Class clsMagazyn
                 lvarDataTable.Load(lvarDrContact)
 
             End If
+            lvarDrContact.Close()
 
         End If
 

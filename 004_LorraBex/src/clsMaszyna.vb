@@ -157,6 +157,7 @@ Public Class clsMaszyna
 
                 Loop
             End If
+            lvarDrMaszyna.Close()
         End If
 
     End Sub
@@ -213,6 +214,7 @@ Public Class clsMaszyna
                     lvarDrContact = .ExecuteQuery()
                 End With
             End If
+            lvarDrContact.Close()
         End If
 
     End Sub
@@ -233,6 +235,7 @@ Public Class clsMaszyna
                 .AddParameter("p_id_maszyna", mvarId)
                 lvarDrContact = .ExecuteQuery()
             End With
+            lvarDrContact.Close()
 
         End If
 
@@ -263,6 +266,7 @@ Public Class clsMaszyna
                 lvarDataTable.Load(lvarDrContact)
 
             End If
+            lvarDrContact.Close()
 
         End If
 

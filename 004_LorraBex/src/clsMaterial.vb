@@ -197,7 +197,7 @@ Public Class clsMaterial
 
           mvarGatunkeId = IIf(IsDBNull(objReader("gatunek_id")), -1, objReader("gatunek_id"))
           mvarDostawcaId = IIf(IsDBNull(objReader("dostawca_id")), "null", objReader("dostawca_id"))
-          mvarDataUtworzenia = IIf(IsDBNull(objReader("data_utworzenia")), String.Empty, objReader("data_utworzenia"))
+          mvarDataUtworzenia = IIf(IsDBNull(objReader("data_utworzenia")), Nothing, objReader("data_utworzenia"))
           ' A database null becomes -1 here, stored as the text "-1". That differs from the "0.0"
           ' default of the parameterless constructor.
           mvarWymiar = IIf(IsDBNull(objReader("wymiar")), -1, objReader("wymiar"))
@@ -210,6 +210,7 @@ Public Class clsMaterial
         End While
 
       End If
+      objReader.Close()
 
     End If
 
@@ -279,6 +280,7 @@ Public Class clsMaterial
           objReader = .ExecuteQuery()
         End With
       End If
+      objReader.Close()
 
     End If
 
@@ -307,6 +309,7 @@ Public Class clsMaterial
 
         objReader = .ExecuteQuery()
       End With
+      objReader.Close()
 
     End If
 
@@ -341,6 +344,7 @@ Public Class clsMaterial
         PobierzWszystkieGatunki.Load(objReader)
 
       End If
+      objReader.Close()
 
     End If
 

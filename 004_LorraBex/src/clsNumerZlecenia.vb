@@ -44,6 +44,7 @@ Public Class clsNumerZlecenia
           Numer = objReader.Item(0)
         End While
       End If
+      objReader.Close()
     End If
 
     ' This is an empty string when the connection is closed or no row comes back. Otherwise it is

@@ -224,6 +224,7 @@ Public Class clsOferta
         End While
 
       End If
+      objReader.Close()
 
     End If
 
@@ -300,6 +301,7 @@ Public Class clsOferta
           objReader = .ExecuteQuery()
         End With
       End If
+      objReader.Close()
 
     End If
 
@@ -329,6 +331,7 @@ Public Class clsOferta
 
         objReader = .ExecuteQuery()
       End With
+      objReader.Close()
 
     End If
 
@@ -362,6 +365,7 @@ Public Class clsOferta
         PobierzWszystkiePozycje.Load(objReader)
 
       End If
+      objReader.Close()
 
     End If
 
@@ -395,6 +399,7 @@ Public Class clsOferta
         PobierzWszystkieWysylki.Load(objReader)
 
       End If
+      objReader.Close()
 
     End If
 

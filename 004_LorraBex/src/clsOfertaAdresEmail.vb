@@ -88,6 +88,7 @@ Public Class clsOfertaAdresEmail
                     mvarEmailId = IIf(IsDBNull(lvarReader.Item("email_id")), -1, lvarReader.Item("email_id"))
                 End While
             End If
+            lvarReader.Close()
         End If
     End Sub
 
@@ -129,6 +130,7 @@ Public Class clsOfertaAdresEmail
                     lvarReader = .ExecuteQuery
                 End With
             End If
+            lvarReader.Close()
         End If
     End Sub
 
@@ -149,6 +151,7 @@ Public Class clsOfertaAdresEmail
                 .AddParameter("p_id_oferta_adres_email", mvarId)
                 lvarReader = .ExecuteQuery
             End With
+            lvarReader.Close()
         End If
     End Sub
 
@@ -179,6 +182,7 @@ Public Class clsOfertaAdresEmail
                 lvarTable = New DataTable()
                 lvarTable.Load(lvarReader)
             End If
+            lvarReader.Close()
         End If
 
         Return lvarTable

@@ -122,6 +122,7 @@ Public Class clsPaczkiWysylki
                     mvarFirmaKurierskaId = IIf(IsDBNull(lvarReader.Item("firma_kurierska_id")), -1, lvarReader.Item("firma_kurierska_id"))
                 End While
             End If
+            lvarReader.Close()
         End If
     End Sub
 
@@ -163,6 +164,7 @@ Public Class clsPaczkiWysylki
                     lvarReader = .ExecuteQuery
                 End With
             End If
+            lvarReader.Close()
         End If
     End Sub
 
@@ -183,6 +185,7 @@ Public Class clsPaczkiWysylki
                 .AddParameter("p_id_paczki_wysylki", mvarId)
                 lvarReader = .ExecuteQuery
             End With
+            lvarReader.Close()
         End If
     End Sub
 
@@ -211,6 +214,7 @@ Public Class clsPaczkiWysylki
                 lvarTable = New DataTable()
                 lvarTable.Load(lvarReader)
             End If
+            lvarReader.Close()
         End If
         Return lvarTable
     End Function

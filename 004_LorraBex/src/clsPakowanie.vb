@@ -110,6 +110,7 @@ Public Class clsPakowanie
                     mvarWaga = IIf(IsDBNull(lvarReader.Item("waga")), String.Empty, lvarReader.Item("waga"))
                 End While
             End If
+            lvarReader.Close()
         End If
     End Sub
 
@@ -150,6 +151,7 @@ Public Class clsPakowanie
                     lvarReader = .ExecuteQuery
                 End With
             End If
+            lvarReader.Close()
         End If
     End Sub
 
@@ -166,6 +168,7 @@ Public Class clsPakowanie
                 .AddParameter("p_id_pakowanie", mvarId)
                 lvarReader = .ExecuteQuery
             End With
+            lvarReader.Close()
         End If
     End Sub
 
@@ -195,6 +198,7 @@ Public Class clsPakowanie
                 lvarTable = New DataTable()
                 lvarTable.Load(lvarReader)
             End If
+            lvarReader.Close()
         End If
         Return lvarTable
     End Function

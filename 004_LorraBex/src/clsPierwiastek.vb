@@ -78,6 +78,7 @@ Public Class clsPierwiastek
                     mvarNazwa = IIf(IsDBNull(lvarReader.Item("nazwa")), String.Empty, lvarReader.Item("nazwa"))
                 End While
             End If
+            lvarReader.Close()
         End If
     End Sub
 
@@ -113,6 +114,7 @@ Public Class clsPierwiastek
                     lvarReader = .ExecuteQuery
                 End With
             End If
+            lvarReader.Close()
         End If
     End Sub
 
@@ -133,6 +135,7 @@ Public Class clsPierwiastek
                 .AddParameter("p_id_pierwiastek", mvarId)
                 lvarReader = .ExecuteQuery
             End With
+            lvarReader.Close()
         End If
     End Sub
 

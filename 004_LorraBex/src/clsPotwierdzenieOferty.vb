@@ -119,9 +119,10 @@ Public Class clsPotwierdzenieOferty
                     mvarOfertaId = IIf(IsDBNull(lvarReader.Item("oferta_id")), -1, lvarReader.Item("oferta_id"))
                     mvarPracownikId = IIf(IsDBNull(lvarReader.Item("pracownik_id")), -1, lvarReader.Item("pracownik_id"))
                     mvarInfomacje = IIf(IsDBNull(lvarReader.Item("informacje")), String.Empty, lvarReader.Item("informacje"))
-                    mvarDataPotwierdzenia = IIf(IsDBNull(lvarReader.Item("data_potwierdzenia")), String.Empty, lvarReader.Item("data_potwierdzenia"))
+                    mvarDataPotwierdzenia = IIf(IsDBNull(lvarReader.Item("data_potwierdzenia")), Nothing, lvarReader.Item("data_potwierdzenia"))
                 End While
             End If
+            lvarReader.Close()
         End If
     End Sub
 
@@ -164,6 +165,7 @@ Public Class clsPotwierdzenieOferty
                     lvarReader = .ExecuteQuery
                 End With
             End If
+            lvarReader.Close()
         End If
     End Sub
 
@@ -183,6 +185,7 @@ Public Class clsPotwierdzenieOferty
                 .AddParameter("p_id_potwierdzenie_oferty", mvarId)
                 lvarReader = .ExecuteQuery
             End With
+            lvarReader.Close()
         End If
     End Sub
 

@@ -78,6 +78,7 @@ Public Class clsPotwierdzenieZlecenia
 
 				Loop
 			End If
+			lvarOdbcDataReader.Close()
 		End If
 	End Sub
 
@@ -112,6 +113,7 @@ Public Class clsPotwierdzenieZlecenia
 					lvarOdbcDataReader = .ExecuteQuery()
 				End With
 			End If
+			lvarOdbcDataReader.Close()
 		End If
 	End Sub
 
@@ -126,6 +128,7 @@ Public Class clsPotwierdzenieZlecenia
 				.AddParameter("p_id_potwierdzenie_zlecenia", mvarId)
 				lvarOdbcDataReader = .ExecuteQuery()
 			End With
+			lvarOdbcDataReader.Close()
 		End If
 	End Sub
 

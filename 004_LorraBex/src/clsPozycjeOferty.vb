@@ -301,6 +301,7 @@ Public Class clsPozycjeOferty
 
 				Loop
 			End If
+			lvarOdbcDataReader.Close()
 		End If
 	End Sub
 
@@ -376,6 +377,7 @@ Public Class clsPozycjeOferty
 					lvarOdbcDataReader = .ExecuteQuery()
 				End With
 			End If
+			lvarOdbcDataReader.Close()
 		End If
 	End Sub
 
@@ -390,6 +392,7 @@ Public Class clsPozycjeOferty
 				.AddParameter("p_id_pozycje_oferty", mvarId)
 				lvarOdbcDataReader = .ExecuteQuery()
 			End With
+			lvarOdbcDataReader.Close()
 		End If
 	End Sub
 
@@ -413,6 +416,7 @@ Public Class clsPozycjeOferty
 				dtReturn.Load(lvarOdbcDataReader)
 				Return dtReturn
 			End If
+			lvarOdbcDataReader.Close()
 		End If
 		Return Nothing
 	End Function

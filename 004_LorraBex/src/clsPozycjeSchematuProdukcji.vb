@@ -152,6 +152,7 @@ Public Class clsPozycjeSchematuProdukcji
           mvarGrupaMaszynyId = IIf(IsDBNull(lvarOdbcDataReader.Item("grupa_maszyny_id")), "null", lvarOdbcDataReader.Item("grupa_maszyny_id"))
         Loop
       End If
+      lvarOdbcDataReader.Close()
     End If
   End Sub
 
@@ -194,6 +195,7 @@ Public Class clsPozycjeSchematuProdukcji
           lvarOdbcDataReader = .ExecuteQuery()
         End With
       End If
+      lvarOdbcDataReader.Close()
     End If
   End Sub
 
@@ -210,6 +212,7 @@ Public Class clsPozycjeSchematuProdukcji
         .AddParameter("p_id_pozycje_schematu_produkcji", mvarId)
         lvarOdbcDataReader = .ExecuteQuery()
       End With
+      lvarOdbcDataReader.Close()
     End If
   End Sub
 End Class

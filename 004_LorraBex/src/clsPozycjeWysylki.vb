@@ -80,6 +80,7 @@ Public Class clsPozycjeWysylki
           mvarIlosc = IIf(IsDBNull(lvarOdbcDataReader.Item("ilosc")), "", lvarOdbcDataReader.Item("ilosc"))
         Loop
       End If
+      lvarOdbcDataReader.Close()
     End If
   End Sub
 
@@ -113,6 +114,7 @@ Public Class clsPozycjeWysylki
           lvarOdbcDataReader = .ExecuteQuery()
         End With
       End If
+      lvarOdbcDataReader.Close()
     End If
   End Sub
 
@@ -129,6 +131,7 @@ Public Class clsPozycjeWysylki
         .AddParameter("p_id_pozycje_wysylki", mvarId)
         lvarOdbcDataReader = .ExecuteQuery()
       End With
+      lvarOdbcDataReader.Close()
     End If
   End Sub
 End Class

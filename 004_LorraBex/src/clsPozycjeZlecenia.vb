@@ -71,6 +71,7 @@ Public Class clsPozycjeZlecenia
                 Loop
 
             End If
+            ldbreader.Close()
 
         End If
     End Sub
@@ -363,6 +364,7 @@ Public Class clsPozycjeZlecenia
                 End With
 
             End If
+            ldbreader.Close()
 
         End If
     End Sub
@@ -379,6 +381,7 @@ Public Class clsPozycjeZlecenia
 
                 ldbreader = .ExecuteQuery()
             End With
+            ldbreader.Close()
 
 
         End If
@@ -406,6 +409,7 @@ Public Class clsPozycjeZlecenia
                 PobierzWszystkieSchematy = dt
 
             End If
+            ldbreader.Close()
 
         End If
     End Function

@@ -52,6 +52,7 @@ Public Class clsPracownik
                     mvarAktywny = IIf(IsDBNull(ldbreader("aktywny")), False, ldbreader("aktywny"))
                 Loop
             End If
+            ldbreader.Close()
         End If
 
     End Sub
@@ -177,6 +178,7 @@ Public Class clsPracownik
                 End With
 
             End If
+            ldbreader.Close()
 
         End If
     End Sub
@@ -193,6 +195,7 @@ Public Class clsPracownik
 
                 ldbreader = .ExecuteQuery()
             End With
+            ldbreader.Close()
 
 
         End If
@@ -219,6 +222,7 @@ Public Class clsPracownik
                 PobierzWszystkichPracownikow = dt
 
             End If
+            ldbreader.Close()
 
         End If
     End Function
@@ -243,6 +247,7 @@ Public Class clsPracownik
                 PobierzWszystkieUpawnienia = dt
 
             End If
+            ldbreader.Close()
 
         End If
     End Function

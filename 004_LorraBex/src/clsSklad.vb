@@ -63,6 +63,7 @@ Public Class clsSklad
                     mvarPierwiastekId = IIf(IsDBNull(lvarReader.Item("pierwiastek_id")), -1, lvarReader.Item("pierwiastek_id"))
                 End While
             End If
+            lvarReader.Close()
         End If
     End Sub
 
@@ -94,6 +95,7 @@ Public Class clsSklad
                     lvarReader = .ExecuteQuery
                 End With
             End If
+            lvarReader.Close()
         End If
     End Sub
 
@@ -108,6 +110,7 @@ Public Class clsSklad
                 .AddParameter("p_id_sklad", mvarId)
                 lvarReader = .ExecuteQuery
             End With
+            lvarReader.Close()
         End If
     End Sub
 End Class

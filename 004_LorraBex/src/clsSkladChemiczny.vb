@@ -87,6 +87,7 @@ Public Class clsSkladChemiczny
                     mvarMaterialId = IIf(IsDBNull(lvarReader.Item("material_id")), -1, lvarReader.Item("material_id"))
                 End While
             End If
+            lvarReader.Close()
         End If
     End Sub
 
@@ -119,6 +120,7 @@ Public Class clsSkladChemiczny
                     lvarReader = .ExecuteQuery
                 End With
             End If
+            lvarReader.Close()
         End If
     End Sub
 
@@ -133,6 +135,7 @@ Public Class clsSkladChemiczny
                 .AddParameter("p_id_sklad_chemiczny", mvarId)
                 lvarReader = .ExecuteQuery
             End With
+            lvarReader.Close()
         End If
     End Sub
 End Class

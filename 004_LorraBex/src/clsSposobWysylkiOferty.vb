@@ -57,6 +57,7 @@ Public Class clsSposobWysylkiOferty
                     mvarNazwa = IIf(IsDBNull(lvarReader.Item("nazwa")), "", lvarReader.Item("nazwa"))
                 End While
             End If
+            lvarReader.Close()
         End If
     End Sub
 
@@ -82,6 +83,7 @@ Public Class clsSposobWysylkiOferty
                     lvarReader = .ExecuteQuery
                 End With
             End If
+            lvarReader.Close()
         End If
     End Sub
 
@@ -96,6 +98,7 @@ Public Class clsSposobWysylkiOferty
                 .AddParameter("p_id_sposob_wysylki_oferty", mvarId)
                 lvarReader = .ExecuteQuery
             End With
+            lvarReader.Close()
         End If
     End Sub
 
@@ -113,6 +116,7 @@ Public Class clsSposobWysylkiOferty
                 PobierzWszystkieOpcje = New DataTable
                 PobierzWszystkieOpcje.Load(lvarReader)
             End If
+            lvarReader.Close()
         End If
     End Function
 

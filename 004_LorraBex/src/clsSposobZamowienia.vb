@@ -57,6 +57,7 @@ Public Class clsSposobZamowienia
                     mvarNazwa = IIf(IsDBNull(lvarReader.Item("nazwa")), "", lvarReader.Item("nazwa"))
                 End While
             End If
+            lvarReader.Close()
         End If
     End Sub
 
@@ -83,6 +84,7 @@ Public Class clsSposobZamowienia
                     lvarReader = .ExecuteQuery
                 End With
             End If
+            lvarReader.Close()
         End If
     End Sub
 
@@ -97,6 +99,7 @@ Public Class clsSposobZamowienia
                 .AddParameter("p_id_sposob_zamowienia", mvarId)
                 lvarReader = .ExecuteQuery
             End With
+            lvarReader.Close()
         End If
     End Sub
 
@@ -114,6 +117,7 @@ Public Class clsSposobZamowienia
                 PobierzWszystkieOpcje = New DataTable
                 PobierzWszystkieOpcje.Load(lvarReader)
             End If
+            lvarReader.Close()
         End If
     End Function
 

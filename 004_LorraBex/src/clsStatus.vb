@@ -57,6 +57,7 @@ Public Class clsStatus
                     mvarNazwa = IIf(IsDBNull(lvarReader.Item("nazwa")), "", lvarReader.Item("nazwa"))
                 End While
             End If
+            lvarReader.Close()
         End If
     End Sub
 
@@ -82,6 +83,7 @@ Public Class clsStatus
                     lvarReader = .ExecuteQuery
                 End With
             End If
+            lvarReader.Close()
         End If
     End Sub
 
@@ -96,6 +98,7 @@ Public Class clsStatus
                 .AddParameter("p_id_status", mvarId)
                 lvarReader = .ExecuteQuery
             End With
+            lvarReader.Close()
         End If
     End Sub
 
@@ -112,6 +115,7 @@ Public Class clsStatus
                 PobierzWszystkieOpcje = New DataTable
                 PobierzWszystkieOpcje.Load(lvarReader)
             End If
+            lvarReader.Close()
         End If
     End Function
 

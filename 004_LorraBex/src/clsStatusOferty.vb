@@ -57,6 +57,7 @@ Public Class clsStatusOferty
                     mvarNazwa = IIf(IsDBNull(lvarReader.Item("nazwa")), "", lvarReader.Item("nazwa"))
                 End While
             End If
+            lvarReader.Close()
         End If
     End Sub
 
@@ -83,6 +84,7 @@ Public Class clsStatusOferty
                     lvarReader = .ExecuteQuery
                 End With
             End If
+            lvarReader.Close()
         End If
     End Sub
 
@@ -97,6 +99,7 @@ Public Class clsStatusOferty
                 .AddParameter("p_id_status_oferty", mvarId)
                 lvarReader = .ExecuteQuery
             End With
+            lvarReader.Close()
         End If
     End Sub
 
@@ -114,6 +117,7 @@ Public Class clsStatusOferty
                 PobierzWszystkieOpcje = New DataTable
                 PobierzWszystkieOpcje.Load(lvarReader)
             End If
+            lvarReader.Close()
         End If
     End Function
 

@@ -62,6 +62,7 @@ Public Class clsStatusWysylki
                     mvarNazwa = IIf(IsDBNull(MyReader("nazwa")), "", MyReader("nazwa"))
                 End While
             End If
+            MyReader.Close()
         End If
 
     End Sub
@@ -95,6 +96,7 @@ Public Class clsStatusWysylki
                     MyReader = .ExecuteQuery
                 End With
             End If
+            MyReader.Close()
         End If
 
     End Sub
@@ -108,6 +110,7 @@ Public Class clsStatusWysylki
                 .AddParameter("p_id_status_wysylki", CStr(mvarId))
                 MyReader = .ExecuteQuery
             End With
+            MyReader.Close()
         End If
 
     End Sub
@@ -128,6 +131,7 @@ Public Class clsStatusWysylki
                 dt = New DataTable
                 dt.Load(MyReader)
             End If
+            MyReader.Close()
         End If
         PobierzWszystkieOpcje = dt
 

@@ -60,6 +60,7 @@ Public Class clsStop
                     mvarNazwa = IIf(IsDBNull(MyReader("nazwa")), String.Empty, MyReader("nazwa"))
                 End While
             End If
+            MyReader.Close()
         End If
 
     End Sub
@@ -93,6 +94,7 @@ Public Class clsStop
                     MyReader = .ExecuteQuery
                 End With
             End If
+            MyReader.Close()
         End If
 
     End Sub
@@ -106,6 +108,7 @@ Public Class clsStop
                 .AddParameter("p_id_stop", mvarId)
                 MyReader = .ExecuteQuery
             End With
+            MyReader.Close()
         End If
 
     End Sub
@@ -126,6 +129,7 @@ Public Class clsStop
                 dt = New DataTable
                 dt.Load(MyReader)
             End If
+            MyReader.Close()
         End If
         PobierzWszystkieOpcje = dt
 

@@ -285,6 +285,7 @@ Public Class clsSwiadectwo
 
                 End While
             End If
+            MyReader.Close()
         End If
 
     End Sub
@@ -353,6 +354,7 @@ Public Class clsSwiadectwo
                     MyReader = .ExecuteQuery
                 End With
             End If
+            MyReader.Close()
         End If
     End Sub
 
@@ -369,6 +371,7 @@ Public Class clsSwiadectwo
                 .AddParameter("p_id_swiadectwo", mvarId)
                 MyReader = .ExecuteQuery
             End With
+            MyReader.Close()
         End If
     End Sub
 #End Region

@@ -90,6 +90,7 @@ Public Class clsSwiadectwoSkladChemiczny
                     mvarWartosc = IIf(IsDBNull(lvarReader("wartosc")), String.Empty, lvarReader("wartosc"))
                 End While
             End If
+            lvarReader.Close()
         End If
     End Sub
 
@@ -127,6 +128,7 @@ Public Class clsSwiadectwoSkladChemiczny
                     lvarReader = .ExecuteQuery()
                 End With
             End If
+            lvarReader.Close()
         End If
     End Sub
     Public Sub Delete(ByVal lvarDbHolder As clsDataBase, ByRef ErrorHandler As BasicClasses.clsErrorHandler)
@@ -139,6 +141,7 @@ Public Class clsSwiadectwoSkladChemiczny
                 .AddParameter("p_id_swiadectwo_sklad_chemiczny", mvarId)
                 lvarReader = .ExecuteQuery()
             End With
+            lvarReader.Close()
         End If
     End Sub
 

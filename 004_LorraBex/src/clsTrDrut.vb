@@ -244,6 +244,7 @@ Public Class clsTrDrut
 
                 End While
             End If
+            MyReader.Close()
 
         End If
 
@@ -302,6 +303,7 @@ Public Class clsTrDrut
                     MyReader = .ExecuteQuery()
                 End With
             End If
+            MyReader.Close()
         End If
     End Sub
 
@@ -318,6 +320,7 @@ Public Class clsTrDrut
                 .AddParameter("p_id_drut", mvarId)
                 MyReader = .ExecuteQuery
             End With
+            MyReader.Close()
         End If
 
     End Sub

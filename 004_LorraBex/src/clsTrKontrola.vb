@@ -240,6 +240,7 @@ Public Class clsTrKontrola
 
                 End While
             End If
+            MyReader.Close()
 
         End If
 
@@ -305,6 +306,7 @@ Public Class clsTrKontrola
                     MyReader = .ExecuteQuery()
                 End With
             End If
+            MyReader.Close()
         End If
     End Sub
 
@@ -321,6 +323,7 @@ Public Class clsTrKontrola
                 .AddParameter("p_id_kontrola", mvarId)
                 MyReader = .ExecuteQuery
             End With
+            MyReader.Close()
         End If
 
     End Sub

@@ -93,6 +93,7 @@ Public Class clsTrMaszynaPozycjiSchematu
                     mvarSzereg = CBool(IIf(IsDBNull(lvarReader!szereg), False, lvarReader!szereg))
                 Loop
             End If
+            lvarReader.Close()
         End If
     End Sub
 #End Region
@@ -132,6 +133,7 @@ Public Class clsTrMaszynaPozycjiSchematu
                     lvarReader = .ExecuteQuery()
                 End With
             End If
+            lvarReader.Close()
         End If
     End Sub
 
@@ -148,6 +150,7 @@ Public Class clsTrMaszynaPozycjiSchematu
                 .AddParameter("p_id_maszyna_pozycji_schematu", CStr(mvarId))
                 lvarReader = .ExecuteQuery()
             End With
+            lvarReader.Close()
         End If
 
     End Sub

@@ -153,6 +153,7 @@ Public Class clsTrMaterialProdukcyjny
                     mvarWytrzymalosc = CStr(IIf(IsDBNull(lvarReader!wytrzymalosc), -1, lvarReader!wytrzymalosc))
                 Loop
             End If
+            lvarReader.Close()
         End If
     End Sub
 #End Region
@@ -204,6 +205,7 @@ Public Class clsTrMaterialProdukcyjny
                     lvarReader = .ExecuteQuery()
                 End With
             End If
+            lvarReader.Close()
         End If
     End Sub
 
@@ -219,6 +221,7 @@ Public Class clsTrMaterialProdukcyjny
                 .AddParameter("p_id_material_produkcyjny", CStr(mvarId))
                 lvarReader = .ExecuteQuery()
             End With
+            lvarReader.Close()
         End If
 
     End Sub

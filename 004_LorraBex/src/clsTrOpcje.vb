@@ -65,6 +65,7 @@ Public Class clsTrOpcje
                     mvarNazwa = CStr(IIf(IsDBNull(lvarReader!nazwa), String.Empty, lvarReader!nazwa))
                 Loop
             End If
+            lvarReader.Close()
         End If
     End Sub
 #End Region
@@ -97,6 +98,7 @@ Public Class clsTrOpcje
                     lvarReader = .ExecuteQuery()
                 End With
             End If
+            lvarReader.Close()
         End If
     End Sub
 
@@ -111,6 +113,7 @@ Public Class clsTrOpcje
                 .AddParameter("p_id_opcja", CStr(mvarId))
                 lvarReader = .ExecuteQuery()
             End With
+            lvarReader.Close()
         End If
 
     End Sub
@@ -134,6 +137,7 @@ Public Class clsTrOpcje
                 lvarTable.Load(lvarReader)
                 Return lvarTable
             End If
+            lvarReader.Close()
         End If
         Return Nothing
     End Function

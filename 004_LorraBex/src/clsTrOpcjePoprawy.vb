@@ -66,6 +66,7 @@ Public Class clsTrOpcjePoprawy
                     mvarNazwa = CStr(IIf(IsDBNull(lvarReader!nazwa), String.Empty, lvarReader!nazwa))
                 Loop
             End If
+            lvarReader.Close()
         End If
     End Sub
 #End Region
@@ -99,6 +100,7 @@ Public Class clsTrOpcjePoprawy
                     lvarReader = .ExecuteQuery()
                 End With
             End If
+            lvarReader.Close()
         End If
     End Sub
 
@@ -115,6 +117,7 @@ Public Class clsTrOpcjePoprawy
                 .AddParameter("p_id_opcje_poprawy", CStr(mvarId))
                 lvarReader = .ExecuteQuery()
             End With
+            lvarReader.Close()
         End If
     End Sub
 
@@ -135,6 +138,7 @@ Public Class clsTrOpcjePoprawy
                 lvarTable.Load(lvarReader)
                 Return lvarTable
             End If
+            lvarReader.Close()
         End If
         Return Nothing
     End Function

@@ -63,6 +63,7 @@ Public Class clsTrOpcjePozycjiSchematu
                     mvarNazwa = CStr(IIf(IsDBNull(lvarReader!nazwa), String.Empty, lvarReader!nazwa))
                 Loop
             End If
+            lvarReader.Close()
         End If
     End Sub
 #End Region
@@ -96,6 +97,7 @@ Public Class clsTrOpcjePozycjiSchematu
                     lvarReader = .ExecuteQuery()
                 End With
             End If
+            lvarReader.Close()
         End If
     End Sub
 
@@ -111,6 +113,7 @@ Public Class clsTrOpcjePozycjiSchematu
                 .AddParameter("p_id_opcja_pozycji_schematu", CStr(mvarId))
                 lvarReader = .ExecuteQuery()
             End With
+            lvarReader.Close()
         End If
 
     End Sub
@@ -132,6 +135,7 @@ Public Class clsTrOpcjePozycjiSchematu
                 lvarTable.Load(lvarReader)
                 Return lvarTable
             End If
+            lvarReader.Close()
         End If
         Return Nothing
     End Function

@@ -185,6 +185,7 @@ Public Class clsTrPozycjeSchematu
                     mvarStatusId = IIf(IsDBNull(lvarDataReader.Item("status_id")) = True, -1, lvarDataReader.Item("status_id"))
                 End While
             End If
+            lvarDataReader.Close()
 
         End If
     End Sub
@@ -242,6 +243,7 @@ Public Class clsTrPozycjeSchematu
 
                 End With
             End If
+            lvarDataReader.Close()
         End If
     End Sub
     ''' <summary>
@@ -261,6 +263,7 @@ Public Class clsTrPozycjeSchematu
                 .AddParameter("p_id_pozycje_schematu", mvarId)
             End With
             lvarDataReader = lvarQRunner.ExecuteQuery
+            lvarDataReader.Close()
         End If
 
     End Sub

@@ -284,6 +284,7 @@ Public Class clsTrPozycjeZlecenia
 
                 End While
             End If
+            lvarDataReader.Close()
 
         End If
     End Sub
@@ -373,6 +374,7 @@ Public Class clsTrPozycjeZlecenia
                     lvarDataReader = .ExecuteQuery
                 End With
             End If
+            lvarDataReader.Close()
         End If
     End Sub
     ''' <summary>
@@ -392,6 +394,7 @@ Public Class clsTrPozycjeZlecenia
                 .AddParameter("p_id_pozycje_zlecenia", mvarId)
             End With
             lvarDataReader = lvarQRunner.ExecuteQuery
+            lvarDataReader.Close()
         End If
 
     End Sub

@@ -111,6 +111,7 @@ Public Class clsTrRodzic
                     End While
 
                 End If
+                lvarOdbcReader.Close()
 
             End If
 
@@ -184,6 +185,7 @@ Public Class clsTrRodzic
                     End With
 
                 End If
+                lvarOdbcReader.Close()
 
             End If
 
@@ -216,6 +218,7 @@ Public Class clsTrRodzic
                     lvarOdbcReader = .ExecuteQuery
 
                 End With
+                lvarOdbcReader.Close()
 
             End If
 

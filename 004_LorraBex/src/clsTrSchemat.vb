@@ -153,6 +153,7 @@ Public Class clsTrSchemat
                     End While
 
                 End If
+                lvarOdbcReader.Close()
 
             End If
 
@@ -233,6 +234,7 @@ Public Class clsTrSchemat
 
                     End With
                 End If
+                lvarOdbcReader.Close()
 
             End If
 
@@ -265,6 +267,7 @@ Public Class clsTrSchemat
                     lvarOdbcReader = .ExecuteQuery
 
                 End With
+                lvarOdbcReader.Close()
 
             End If
 

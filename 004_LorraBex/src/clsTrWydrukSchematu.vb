@@ -59,6 +59,7 @@ Public Class clsTrWydrukSchematu
                 End While
 
             End If
+            lvarOdbcReader.Close()
         End If
         Return lvarKlucz
     End Function
@@ -84,6 +85,7 @@ Public Class clsTrWydrukSchematu
                 .AddParameter("p_klucz", Klucz)
                 lvarOdbcReader = .ExecuteQuery
             End With
+            lvarOdbcReader.Close()
         End If
         Return lvarWynik
     End Function

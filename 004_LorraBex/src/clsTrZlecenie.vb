@@ -157,6 +157,7 @@ Public Class clsTrZlecenie
                     End While
 
                 End If
+                lvarOdbcReader.Close()
             End If
         Catch Ex As Exception
             ' The handler receives the underlying message, and the caller gets only the generic
@@ -240,6 +241,7 @@ Public Class clsTrZlecenie
 
 
                 End If
+                lvarOdbcReader.Close()
 
             End If
 
@@ -272,6 +274,7 @@ Public Class clsTrZlecenie
                     lvarOdbcReader = .ExecuteQuery
 
                 End With
+                lvarOdbcReader.Close()
 
             End If
 

@@ -54,6 +54,7 @@ Public Class clsTrZwickUstawienie
                 mvarNazwa = IIf(IsDBNull(lvarLoader.Item("nazwa")), String.Empty, lvarLoader.Item("nazwa"))
             End While
         End If
+        lvarLoader.Close()
     End Sub
 
     Public Sub Save(lvarDBHolder As clsDataBase, ByRef ErrorHandler As clsErrorHandler)
@@ -85,6 +86,7 @@ Public Class clsTrZwickUstawienie
                 lvarLoader = .ExecuteQuery
             End With
         End If
+        lvarLoader.Close()
     End Sub
 
     Public Sub Delete(lvarDbHolder As clsDataBase, ByRef ErrorHandler As clsErrorHandler)
@@ -101,6 +103,7 @@ Public Class clsTrZwickUstawienie
             .AddParameter("p_id_zwick_ustawienie", mvarId)
             lvarLoader = .ExecuteQuery
         End With
+        lvarLoader.Close()
     End Sub
 
     Public Shared Function PobierzWszystkieOpcje(lvarDbHolder As clsDataBase, ByRef ErrorHandler As clsErrorHandler) As DataTable
@@ -122,6 +125,7 @@ Public Class clsTrZwickUstawienie
             PobierzWszystkieOpcje = New DataTable
             PobierzWszystkieOpcje.Load(lvarLoader)
         End If
+        lvarLoader.Close()
     End Function
 
     ''' <summary>

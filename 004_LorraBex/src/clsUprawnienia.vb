@@ -97,6 +97,7 @@ Public Class clsUprawnienia
                     mvarWyznOdczytu = IIf(IsDBNull(lvarReader("wyzn_odczytu")), False, lvarReader("wyzn_odczytu"))
                 End While
             End If
+            lvarReader.Close()
         End If
     End Sub
 
@@ -134,6 +135,7 @@ Public Class clsUprawnienia
                     lvarReader = .ExecuteQuery()
                 End With
             End If
+            lvarReader.Close()
         End If
     End Sub
     Public Sub Delete(ByVal lvarDbHolder As clsDataBase, ByRef ErrorHandler As BasicClasses.clsErrorHandler)
@@ -147,6 +149,7 @@ Public Class clsUprawnienia
                 .AddParameter("p_id_uprawnienia", mvarId)
                 lvarReader = .ExecuteQuery()
             End With
+            lvarReader.Close()
         End If
     End Sub
 

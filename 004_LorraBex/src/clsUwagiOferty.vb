@@ -68,6 +68,7 @@ Public Class clsUwagiOferty
                     mvarInfomacje = IIf(IsDBNull(lvarReader("informacje")), String.Empty, lvarReader("informacje"))
                 End While
             End If
+            lvarReader.Close()
         End If
     End Sub
 
@@ -101,6 +102,7 @@ Public Class clsUwagiOferty
                     lvarReader = .ExecuteQuery()
                 End With
             End If
+            lvarReader.Close()
         End If
     End Sub
     Public Sub Delete(ByVal lvarDbHolder As clsDataBase, ByRef ErrorHandler As BasicClasses.clsErrorHandler)
@@ -113,6 +115,7 @@ Public Class clsUwagiOferty
                 .AddParameter("p_id_uwagi_oferty", mvarId)
                 lvarReader = .ExecuteQuery()
             End With
+            lvarReader.Close()
         End If
     End Sub
 

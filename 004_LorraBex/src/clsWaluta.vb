@@ -53,6 +53,7 @@ Public Class clsWaluta
                     mvarNazwa = IIf(IsDBNull(lvarReader("nazwa")), "", lvarReader("nazwa"))
                 End While
             End If
+            lvarReader.Close()
         End If
     End Sub
 
@@ -83,6 +84,7 @@ Public Class clsWaluta
                     lvarReader = .ExecuteQuery()
                 End With
             End If
+            lvarReader.Close()
         End If
     End Sub
     Public Sub Delete(ByVal lvarDbHolder As clsDataBase, ByRef ErrorHandler As BasicClasses.clsErrorHandler)
@@ -94,6 +96,7 @@ Public Class clsWaluta
                 .AddParameter("p_id_waluta", mvarId)
                 lvarReader = .ExecuteQuery()
             End With
+            lvarReader.Close()
         End If
     End Sub
 
@@ -115,6 +118,7 @@ Public Class clsWaluta
                 dt.Load(lvarReader)
                 Return dt
             End If
+            lvarReader.Close()
         End If
         Return Nothing
     End Function

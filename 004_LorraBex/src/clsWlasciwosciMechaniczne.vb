@@ -113,6 +113,7 @@ Public Class clsWlasciwosciMechaniczne
                     mvarProcent = IIf(IsDBNull(lvarReader("procent")), String.Empty, lvarReader("procent"))
                 End While
             End If
+            lvarReader.Close()
         End If
     End Sub
 
@@ -153,6 +154,7 @@ Public Class clsWlasciwosciMechaniczne
                     lvarReader = .ExecuteQuery()
                 End With
             End If
+            lvarReader.Close()
         End If
     End Sub
     Public Sub Delete(ByVal lvarDbHolder As clsDataBase, ByRef ErrorHandler As BasicClasses.clsErrorHandler)
@@ -165,6 +167,7 @@ Public Class clsWlasciwosciMechaniczne
                 .AddParameter("p_id_wlasciwosci_mechaniczne", mvarId)
                 lvarReader = .ExecuteQuery()
             End With
+            lvarReader.Close()
         End If
     End Sub
 

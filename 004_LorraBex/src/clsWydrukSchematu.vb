@@ -47,6 +47,7 @@ Public Class clsWydrukSchematu
                     lvarKlucz = lvarDataReader(0)
                 End While
             End If
+            lvarDataReader.Close()
 
         End If
         Return lvarKlucz
@@ -67,6 +68,7 @@ Public Class clsWydrukSchematu
                 .AddParameter("p_klucz", Klucz)
                 lvarDataReader = .ExecuteQuery
             End With
+            lvarDataReader.Close()
         End If
         ' Always returns an empty string, so the result says nothing about whether the key existed
         ' or was removed.

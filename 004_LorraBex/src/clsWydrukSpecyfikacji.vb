@@ -51,6 +51,7 @@ Public Class clsWydrukSpecyfikacji
                     lvarKlucz = lvarDataReader(0)
                 End While
             End If
+            lvarDataReader.Close()
 
         End If
         Return lvarKlucz
@@ -71,6 +72,7 @@ Public Class clsWydrukSpecyfikacji
                 .AddParameter("p_klucz", Klucz)
                 lvarDataReader = .ExecuteQuery
             End With
+            lvarDataReader.Close()
         End If
         ' Always returns an empty string, so callers cannot tell from it whether a key was
         ' removed.

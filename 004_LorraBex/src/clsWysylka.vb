@@ -90,6 +90,7 @@ Public Class clsWysylka
 
                 End While
             End If
+            p_data_reader.Close()
         End If
     End Sub
 
@@ -126,6 +127,7 @@ Public Class clsWysylka
 
                 End With
             End If
+            lvarDataReader.Close()
         End If
     End Sub
 
@@ -139,6 +141,7 @@ Public Class clsWysylka
                 .AddParameter("p_id_wysylka", mvarID)
                 lvarDataReader = .ExecuteQuery()
             End With
+            lvarDataReader.Close()
         End If
     End Sub
 
@@ -156,6 +159,7 @@ Public Class clsWysylka
                 Return objDt
 
             End If
+            lvarDataReader.Close()
         End If
         Return Nothing
     End Function
@@ -174,6 +178,7 @@ Public Class clsWysylka
                 Return objDt
 
             End If
+            lvarDataReader.Close()
         End If
         Return Nothing
     End Function

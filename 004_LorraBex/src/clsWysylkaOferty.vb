@@ -77,6 +77,7 @@ Public Class clsWysylkaOferty
 
                 End While
             End If
+            p_data_reader.Close()
         End If
     End Sub
 
@@ -111,6 +112,7 @@ Public Class clsWysylkaOferty
 
                 End With
             End If
+            lvarDataReader.Close()
         End If
     End Sub
 
@@ -123,6 +125,7 @@ Public Class clsWysylkaOferty
                 .AddParameter("p_id_wysylka_oferty", mvarID)
                 lvarDataReader = .ExecuteQuery()
             End With
+            lvarDataReader.Close()
         End If
     End Sub
 
@@ -141,6 +144,7 @@ Public Class clsWysylkaOferty
                 Return objDt
 
             End If
+            lvarDataReader.Close()
         End If
         Return Nothing
     End Function

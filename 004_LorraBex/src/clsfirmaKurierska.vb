@@ -76,6 +76,7 @@ Public Class clsFirmaKurierska
 
                 Loop
             End If
+            ldtr.Close()
         End If
 
     End Sub
@@ -117,6 +118,7 @@ Public Class clsFirmaKurierska
 
                 End With
             End If
+            ldtr.Close()
         End If
     End Sub
 
@@ -132,6 +134,7 @@ Public Class clsFirmaKurierska
                 .AddParameter("p_id_firma_kurierska", mvarId)
                 ldtr = .ExecuteQuery
             End With
+            ldtr.Close()
         End If
     End Sub
 
@@ -155,6 +158,7 @@ Public Class clsFirmaKurierska
                 ld.Load(ldtr)
                 Return ld
             End If
+            ldtr.Close()
         End If
         Return Nothing
     End Function

@@ -9,7 +9,8 @@
 -- The classes keep "no value" as -1 in their reference ids, as the text "null" in clsGatunek.StopId
 -- and clsMaterial.DostawcaId / WalutaId, and as "" in the text fields that hold numbers (they load
 -- NULL back as those); the texts store these markers as NULL, so a new record's unset references
--- pass the foreign keys. Numbers held as text go through liczba() (10_query_store.sql), which takes
+-- pass the foreign keys; clsMaterial's unset creation date (Date.MinValue, as a NULL one loads) is
+-- stored as NULL. Numbers held as text go through liczba() (10_query_store.sql), which takes
 -- the decimal comma of CStr under pl-PL as well as the point.
 
 INSERT INTO queries_oem.cls_email (id, query) VALUES
@@ -85,13 +86,13 @@ INSERT INTO queries_oem.cls_material (id, query) VALUES
      FROM oem.material WHERE id = ?::integer'),
 (2, 'INSERT INTO oem.material (gatunek_id, dostawca_id, data_utworzenia, wymiar, wytop, wytrzymalosc, wydluzenie,
        ilosc, cena, waluta_id)
-     VALUES (NULLIF(?::integer, -1), NULLIF(?::text, ''null'')::integer, ?::timestamp, liczba(?::text), ?,
+     VALUES (NULLIF(?::integer, -1), NULLIF(?::text, ''null'')::integer, NULLIF(?::timestamp, ''0001-01-01''), liczba(?::text), ?,
        liczba(?::text), liczba(?::text), liczba(?::text), liczba(?::text),
        NULLIF(?::text, ''null'')::integer)
      RETURNING id'),
 (3, 'WITH p (id, gatunek_id, dostawca_id, data_utworzenia, wymiar, wytop, wytrzymalosc, wydluzenie, ilosc, cena,
        waluta_id) AS
-       (VALUES (?::integer, NULLIF(?::integer, -1), NULLIF(?::text, ''null'')::integer, ?::timestamp,
+       (VALUES (?::integer, NULLIF(?::integer, -1), NULLIF(?::text, ''null'')::integer, NULLIF(?::timestamp, ''0001-01-01''),
                 liczba(?::text), ?::text, liczba(?::text), liczba(?::text), liczba(?::text),
                 liczba(?::text), NULLIF(?::text, ''null'')::integer))
      UPDATE oem.material t SET gatunek_id = p.gatunek_id, dostawca_id = p.dostawca_id,

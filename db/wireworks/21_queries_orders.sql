@@ -13,7 +13,9 @@
 -- clsPozycjeZlecenia start as "" and load NULL as "-1", and both are stored as NULL. Numbers held
 -- as text go through liczba() (10_query_store.sql), which takes a decimal comma as well as a point.
 -- clsSwiadectwo sends its dates as text through CStr; a Date left unset (Date.MinValue) gives the
--- time-only text 00:00:00, stored as NULL, which loads as Date.MinValue again.
+-- time-only text 00:00:00, stored as NULL, which loads as Date.MinValue again. The classes that send
+-- a Date as it is (clsOferta, clsPotwierdzenieOferty, clsWysylkaOferty, clsWysylka) store
+-- Date.MinValue, which a NULL date loads as, as NULL too.
 
 INSERT INTO queries_oem.cls_klient (id, query) VALUES
 (1, 'SELECT id, nazwa_pelna, nazwa_skrocona, ulica, numer, kod_pocztowy, miejscowosc, kraj, telefon, e_mail, nip,
@@ -42,12 +44,12 @@ INSERT INTO queries_oem.cls_oferta (id, query) VALUES
      FROM oem.oferta WHERE id = ?::integer'),
 (2, 'INSERT INTO oem.oferta (data_oferty, data_waznosci, pracownik_id, klient_id, status_oferty_id, potwierdzenie_id,
        sposob_wysylki_oferty_id, uwagi, numer, email_id, opis_zakonczenia, zlecenie_id, czas_realizacji)
-     VALUES (?::timestamp, ?::timestamp, NULLIF(?::integer, -1), NULLIF(?::integer, -1), NULLIF(?::integer, -1),
+     VALUES (NULLIF(?::timestamp, ''0001-01-01''), NULLIF(?::timestamp, ''0001-01-01''), NULLIF(?::integer, -1), NULLIF(?::integer, -1), NULLIF(?::integer, -1),
        NULLIF(?::integer, -1), NULLIF(?::integer, -1), ?, ?, NULLIF(?::integer, -1), ?, NULLIF(?::integer, -1), ?)
      RETURNING id'),
 (3, 'WITH p (id, data_oferty, data_waznosci, pracownik_id, klient_id, status_oferty_id, potwierdzenie_id,
             sposob_wysylki_oferty_id, uwagi, numer, email_id, opis_zakonczenia, zlecenie_id, czas_realizacji) AS
-       (VALUES (?::integer, ?::timestamp, ?::timestamp, NULLIF(?::integer, -1), NULLIF(?::integer, -1),
+       (VALUES (?::integer, NULLIF(?::timestamp, ''0001-01-01''), NULLIF(?::timestamp, ''0001-01-01''), NULLIF(?::integer, -1), NULLIF(?::integer, -1),
                 NULLIF(?::integer, -1), NULLIF(?::integer, -1), NULLIF(?::integer, -1), ?::text, ?::text,
                 NULLIF(?::integer, -1), ?::text, NULLIF(?::integer, -1), ?::text))
      UPDATE oem.oferta t SET data_oferty = p.data_oferty, data_waznosci = p.data_waznosci,
@@ -115,9 +117,9 @@ INSERT INTO queries_oem.cls_potwierdzenie_oferty (id, query) VALUES
 (1, 'SELECT id, oferta_id, pracownik_id, informacje, data_potwierdzenia FROM oem.potwierdzenie_oferty
      WHERE id = ?::integer'),
 (2, 'INSERT INTO oem.potwierdzenie_oferty (oferta_id, pracownik_id, informacje, data_potwierdzenia)
-     VALUES (NULLIF(?::integer, -1), NULLIF(?::integer, -1), ?, ?::timestamp) RETURNING id'),
+     VALUES (NULLIF(?::integer, -1), NULLIF(?::integer, -1), ?, NULLIF(?::timestamp, ''0001-01-01'')) RETURNING id'),
 (3, 'WITH p (id, oferta_id, pracownik_id, informacje, data_potwierdzenia) AS
-       (VALUES (?::integer, NULLIF(?::integer, -1), NULLIF(?::integer, -1), ?::text, ?::timestamp))
+       (VALUES (?::integer, NULLIF(?::integer, -1), NULLIF(?::integer, -1), ?::text, NULLIF(?::timestamp, ''0001-01-01'')))
      UPDATE oem.potwierdzenie_oferty t SET oferta_id = p.oferta_id, pracownik_id = p.pracownik_id,
        informacje = p.informacje, data_potwierdzenia = p.data_potwierdzenia
      FROM p WHERE t.id = p.id'),
@@ -126,9 +128,9 @@ INSERT INTO queries_oem.cls_potwierdzenie_oferty (id, query) VALUES
 INSERT INTO queries_oem.cls_wysylka_oferty (id, query) VALUES
 (1, 'SELECT id, oferta_id, data_wysylki, pracownik_id FROM oem.wysylka_oferty WHERE id = ?::integer'),
 (2, 'INSERT INTO oem.wysylka_oferty (oferta_id, data_wysylki, pracownik_id)
-     VALUES (NULLIF(?::integer, -1), ?::timestamp, NULLIF(?::integer, -1)) RETURNING id'),
+     VALUES (NULLIF(?::integer, -1), NULLIF(?::timestamp, ''0001-01-01''), NULLIF(?::integer, -1)) RETURNING id'),
 (3, 'WITH p (id, oferta_id, data_wysylki, pracownik_id) AS
-       (VALUES (?::integer, NULLIF(?::integer, -1), ?::timestamp, NULLIF(?::integer, -1)))
+       (VALUES (?::integer, NULLIF(?::integer, -1), NULLIF(?::timestamp, ''0001-01-01''), NULLIF(?::integer, -1)))
      UPDATE oem.wysylka_oferty t SET oferta_id = p.oferta_id, data_wysylki = p.data_wysylki,
        pracownik_id = p.pracownik_id
      FROM p WHERE t.id = p.id'),
@@ -205,9 +207,9 @@ INSERT INTO queries_oem.cls_pozycje_schematu_produkcji (id, query) VALUES
 INSERT INTO queries_oem.cls_wysylka (id, query) VALUES
 (1, 'SELECT id, zlecenie_id, numer, data_wysylki, pracownik_id FROM oem.wysylka WHERE id = ?::integer'),
 (2, 'INSERT INTO oem.wysylka (zlecenie_id, numer, data_wysylki, pracownik_id)
-     VALUES (NULLIF(?::integer, -1), ?, ?::timestamp, NULLIF(?::integer, -1)) RETURNING id'),
+     VALUES (NULLIF(?::integer, -1), ?, NULLIF(?::timestamp, ''0001-01-01''), NULLIF(?::integer, -1)) RETURNING id'),
 (3, 'WITH p (id, zlecenie_id, numer, data_wysylki, pracownik_id) AS
-       (VALUES (?::integer, NULLIF(?::integer, -1), ?::text, ?::timestamp, NULLIF(?::integer, -1)))
+       (VALUES (?::integer, NULLIF(?::integer, -1), ?::text, NULLIF(?::timestamp, ''0001-01-01''), NULLIF(?::integer, -1)))
      UPDATE oem.wysylka t SET zlecenie_id = p.zlecenie_id, numer = p.numer, data_wysylki = p.data_wysylki,
        pracownik_id = p.pracownik_id
      FROM p WHERE t.id = p.id'),

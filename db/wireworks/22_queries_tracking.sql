@@ -11,7 +11,8 @@
 -- the texts store those markers as NULL; numbers held as text go through liczba()
 -- (10_query_store.sql), which takes a decimal comma as well as a point. A date sent as text through
 -- CStr and left unset (Date.MinValue) gives 00:00:00, stored as NULL (clsTrZlecenie,
--- clsTrMaterialProdukcyjny). A change date held as text (DataZmiany) arrives as NULL or quoted
+-- clsTrMaterialProdukcyjny); one sent as a Date and left unset (clsTrDrut, clsTrKontrola) is stored
+-- as NULL as well. A change date held as text (DataZmiany) arrives as NULL or quoted
 -- ('...'), and loads as text, yyyy-mm-dd hh:mi:ss.
 
 INSERT INTO queries_tracking.cls_drut (id, query) VALUES
@@ -20,12 +21,12 @@ INSERT INTO queries_tracking.cls_drut (id, query) VALUES
      FROM tracking.drut WHERE id = ?::integer'),
 (2, 'INSERT INTO tracking.drut (data_utworzenia, pozycje_schematu_id, pracownik_id, maszyna_id, pakowanie_id,
        wymiar_min, wymiar_max, uwagi, opcja_id, parametr_maszyny)
-     VALUES (?::timestamp, NULLIF(?::integer, -1), NULLIF(?::integer, -1), NULLIF(?::integer, -1),
+     VALUES (NULLIF(?::timestamp, ''0001-01-01''), NULLIF(?::integer, -1), NULLIF(?::integer, -1), NULLIF(?::integer, -1),
        NULLIF(?::integer, -1), liczba(NULLIF(?::text, '''')), liczba(NULLIF(?::text, '''')),
        ?, NULLIF(?::integer, -1), liczba(NULLIF(?::text, ''''))) RETURNING id'),
 (3, 'WITH p (id, data_utworzenia, pozycje_schematu_id, pracownik_id, maszyna_id, pakowanie_id, wymiar_min,
        wymiar_max, uwagi, opcja_id, parametr_maszyny) AS
-       (VALUES (?::integer, ?::timestamp, NULLIF(?::integer, -1), NULLIF(?::integer, -1), NULLIF(?::integer, -1),
+       (VALUES (?::integer, NULLIF(?::timestamp, ''0001-01-01''), NULLIF(?::integer, -1), NULLIF(?::integer, -1), NULLIF(?::integer, -1),
          NULLIF(?::integer, -1), liczba(NULLIF(?::text, '''')), liczba(NULLIF(?::text, '''')),
          ?::text, NULLIF(?::integer, -1), liczba(NULLIF(?::text, ''''))))
      UPDATE tracking.drut t SET data_utworzenia = p.data_utworzenia, pozycje_schematu_id = p.pozycje_schematu_id,
@@ -46,7 +47,7 @@ INSERT INTO queries_tracking.cls_kontrola (id, query) VALUES
        liczba(NULLIF(NULLIF(NULLIF(?::text, ''null''), ''''), ''-1'')),
        liczba(NULLIF(NULLIF(NULLIF(?::text, ''null''), ''''), ''-1'')),
        NULLIF(?::integer, -1), NULLIF(NULLIF(?::text, ''null''), '''')::integer, NULLIF(?::integer, -1),
-       ?::timestamp, ?, NULLIF(NULLIF(?::text, ''null''), '''')::integer,
+       NULLIF(?::timestamp, ''0001-01-01''), ?, NULLIF(NULLIF(?::text, ''null''), '''')::integer,
        liczba(NULLIF(NULLIF(?::text, ''null''), '''')), liczba(NULLIF(NULLIF(?::text, ''null''), '''')),
        liczba(NULLIF(NULLIF(?::text, ''null''), '''')), liczba(NULLIF(NULLIF(?::text, ''null''), '''')),
        NULLIF(NULLIF(?::text, ''null''), '''')::integer) RETURNING id'),
@@ -57,7 +58,7 @@ INSERT INTO queries_tracking.cls_kontrola (id, query) VALUES
          liczba(NULLIF(NULLIF(NULLIF(?::text, ''null''), ''''), ''-1'')),
          liczba(NULLIF(NULLIF(NULLIF(?::text, ''null''), ''''), ''-1'')),
          NULLIF(?::integer, -1), NULLIF(NULLIF(?::text, ''null''), '''')::integer, NULLIF(?::integer, -1),
-         ?::timestamp, ?::text, NULLIF(NULLIF(?::text, ''null''), '''')::integer,
+         NULLIF(?::timestamp, ''0001-01-01''), ?::text, NULLIF(NULLIF(?::text, ''null''), '''')::integer,
          liczba(NULLIF(NULLIF(?::text, ''null''), '''')), liczba(NULLIF(NULLIF(?::text, ''null''), '''')),
          liczba(NULLIF(NULLIF(?::text, ''null''), '''')), liczba(NULLIF(NULLIF(?::text, ''null''), '''')),
          NULLIF(NULLIF(?::text, ''null''), '''')::integer))

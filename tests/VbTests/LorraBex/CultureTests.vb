@@ -45,6 +45,16 @@ Public Class CultureTests
         lvarLoaded.Save(lvarDb, lvarHandler)
         Assert.True(CBool(Scalar(lvarDb, lvarHandler, "SELECT cena IS NULL FROM oem.pozycje_oferty WHERE id = ?::integer", lvarPozycja.Id)))
 
+        ' A NULL date sent as a Date loads as Date.MinValue and is saved back as NULL.
+        For Each lvarCase In {({New clsMaterial, "oem.material", "data_utworzenia"}),
+                              ({New clsPotwierdzenieOferty, "oem.potwierdzenie_oferty", "data_potwierdzenia"})}
+            Dim lvarRecord = Saved(lvarDb, lvarHandler, lvarCase(0))
+            Scalar(lvarDb, lvarHandler, "UPDATE " & lvarCase(1) & " SET " & lvarCase(2) & " = NULL WHERE id = ?::integer RETURNING id", lvarRecord.Id)
+            Activator.CreateInstance(lvarRecord.GetType(), lvarRecord.Id, lvarDb, lvarHandler).Save(lvarDb, lvarHandler)
+            Assert.True(CBool(Scalar(lvarDb, lvarHandler, "SELECT " & lvarCase(2) & " IS NULL FROM " & lvarCase(1) & " WHERE id = ?::integer", lvarRecord.Id)))
+            lvarRecord.Delete(lvarDb, lvarHandler)
+        Next
+
         DeleteAll(lvarDb, lvarHandler, lvarZlecenie, lvarPozycja)
         Assert.Empty(lvarHandler)
         lvarDb.Close()
