@@ -260,7 +260,7 @@ namespace CsTests.GalneRia
             InUnitOfWork(uow =>
             {
                 new Repository<OemPozycjaZlecenia>(uow).Delete(pozycja);
-                uow.Session.CreateSQLQuery("DELETE FROM oem.pozycje_zlecenia WHERE id = " + inserted).ExecuteUpdate();
+                uow.Session.CreateSQLQuery("DELETE FROM oem.pozycje_zlecenia WHERE id = :id").SetInt32("id", inserted).ExecuteUpdate();
             });
         }
 
