@@ -105,7 +105,7 @@ Public Class clsUpdater
     Dim mVarSSLMode As String
     Dim mVarIsDefined As Boolean
 
-    Dim uVarDbHolder As clsDataBase
+    Dim mVarDbHolder As clsDataBase
     Dim mVarApp As clsApplication
 
     Sub New()
@@ -114,7 +114,7 @@ Public Class clsUpdater
 
             Try
 
-                uVarDbHolder = New clsDataBase(mVarODBCDriverName,
+                mVarDbHolder = New clsDataBase(mVarODBCDriverName,
                                                mVarDBServerIPAddress,
                                                mVarDBServerPort,
                                                mVarUserName,
@@ -130,7 +130,7 @@ Public Class clsUpdater
                 End If
 
 
-                uVarDbHolder.Close()
+                mVarDbHolder.Close()
 
             Catch ex As Exception
 
@@ -178,7 +178,7 @@ Public Class clsUpdater
 
         Try
 
-            Dim p As Process = Process.Start(startInfo)
+            Process.Start(startInfo)
             Application.Exit()
 
         Catch ex As Exception
@@ -193,12 +193,11 @@ Public Class clsUpdater
 
         'Restart code
         Dim ProcessStartInfo As New ProcessStartInfo()
-        Dim ProcessObject As New Process()
         ProcessStartInfo.FileName = Application.ExecutablePath
 
         Try
 
-            ProcessObject = Process.Start(ProcessStartInfo)
+            Process.Start(ProcessStartInfo)
             Application.Exit()
 
         Catch ex As Exception
@@ -372,7 +371,7 @@ Public Class clsUpdater
 
         Do Until mVarAppVersion = mVarApp.Version
 
-            vAppFiles = mVarApp.GetFilesCollection(uVarDbHolder, mVarAppVersion + 1)
+            vAppFiles = mVarApp.GetFilesCollection(mVarDbHolder, mVarAppVersion + 1)
 
             frmUpdate.Show()
             frmUpdate.Label1.Text = "Updating: " & Application.ProductName
@@ -395,7 +394,7 @@ Public Class clsUpdater
             For i = 0 To vAppFiles.Count - 1
 
                 frmUpdate.Label2.Text = "Downloading: " & vAppFiles(i).FileName
-                vAppFiles(i).SaveFile(Application.StartupPath, uVarDbHolder)
+                vAppFiles(i).SaveFile(Application.StartupPath, mVarDbHolder)
                 frmUpdate.Label2.Refresh()
 
             Next
@@ -419,7 +418,7 @@ Public Class clsUpdater
 
     Public Function CheckForUpdates() As Boolean
 
-        mVarApp = New clsApplication(Application.ProductName, uVarDbHolder)
+        mVarApp = New clsApplication(Application.ProductName, mVarDbHolder)
 
         If mVarApp.Name Is Nothing Then
 

@@ -68,7 +68,7 @@ Public Class UpdaterTests
         Dim lvarUpdater As New clsUpdater()
         lvarUpdater.AppVersion = InstalledVersion
         ' Only New() opens the update store, from the registry; the test hands the updater its connection.
-        GetType(clsUpdater).GetField("uVarDbHolder", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(lvarUpdater, mvarDb)
+        GetType(clsUpdater).GetField("mVarDbHolder", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(lvarUpdater, mvarDb)
         Assert.Equal(Expected, lvarUpdater.CheckForUpdates())
     End Sub
 
