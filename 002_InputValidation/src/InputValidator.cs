@@ -62,7 +62,7 @@ namespace InputValidation
 
             // Checks the typed text rather than the selected item, for combo boxes that allow free
             // entry.
-            if (!inputSpecification.IsSatisfiedBy((string)inputComboBox.Text.Trim(), ref errorMessage))
+            if (!inputSpecification.IsSatisfiedBy(inputComboBox.Text.Trim(), ref errorMessage))
             {
                 e.Cancel = true;
                 inputComboBox.SelectAll();

@@ -33,7 +33,7 @@ namespace InputValidation.GeneralRules
         {
             try
             {
-                var address = new MailAddress(email);
+                new MailAddress(email);
 
                 return true;
             }
