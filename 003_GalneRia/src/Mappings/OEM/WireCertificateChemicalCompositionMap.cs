@@ -4,12 +4,12 @@ using GalneRia.Entities.OEM;
 namespace GalneRia.Mappings.OEM
 {
     /// <summary>
-    /// Maps one element entry on a wire certificate. Table, sequence and class names keep the
-    /// "Copmosition" spelling used by the database objects.
+    /// Maps one element entry on a wire certificate. The table and sequence names keep
+    /// the "Copmosition" spelling of the database objects.
     /// </summary>
-    class WireCertificateChemicalCopmositionMap : ClassMap<WireCertificateChemicalComposition>
+    class WireCertificateChemicalCompositionMap : ClassMap<WireCertificateChemicalComposition>
     {
-        public WireCertificateChemicalCopmositionMap()
+        public WireCertificateChemicalCompositionMap()
         {
             Schema("oem");
             Table("wire_certificate_chemical_copmosition");
