@@ -19,8 +19,7 @@ namespace GalneRia.Specification.LogicalOperators
                 // test the same object. AndAlso skips the right side when the left is false.
                 var exprBody = Expression.AndAlso(Expression.Invoke(Left.SpecExpression, paramExpr),
                                                   Expression.Invoke(Right.SpecExpression, paramExpr));
-                var finalExpr = Expression.Lambda<Func<T, bool>>(exprBody, paramExpr);
-                return finalExpr;
+                return Expression.Lambda<Func<T, bool>>(exprBody, paramExpr);
             }
         }
     }

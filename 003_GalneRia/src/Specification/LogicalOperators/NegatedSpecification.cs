@@ -31,8 +31,7 @@ namespace GalneRia.Specification.LogicalOperators
                 // Invoke wraps the inner lambda, so its own parameter need not be rewritten. A new
                 // expression is built on every read.
                 var exprBody = Expression.Not(Expression.Invoke(_inner.SpecExpression, paramExpr));
-                var finalExpr = Expression.Lambda<Func<T, bool>>(exprBody, paramExpr);
-                return finalExpr;
+                return Expression.Lambda<Func<T, bool>>(exprBody, paramExpr);
             }
         }
     }

@@ -19,8 +19,7 @@ namespace GalneRia.Specification.LogicalOperators
                 // matches.
                 var exprBody = Expression.OrElse(Expression.Invoke(Left.SpecExpression, paramExpr),
                                                  Expression.Invoke(Right.SpecExpression, paramExpr));
-                var finalExpr = Expression.Lambda<Func<T, bool>>(exprBody, paramExpr);
-                return finalExpr;
+                return Expression.Lambda<Func<T, bool>>(exprBody, paramExpr);
             }
         }
     }
