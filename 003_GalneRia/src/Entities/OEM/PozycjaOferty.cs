@@ -3,7 +3,7 @@ using GalneRia.Entities.Interfaces;
 namespace GalneRia.Entities.OEM
 {
     ///<summary>
-    /// mplementacja obiektu encji dla tabeli PozycjaOferty
+    /// Implementacja obiektu encji dla tabeli PozycjaOferty
     ///</summary>
     public class PozycjaOferty : IdEntity
     {

@@ -4,7 +4,7 @@ using GalneRia.Entities.Interfaces;
 namespace GalneRia.Entities.OEM
 {
     ///<summary>
-    /// mplementacja obiektu encji dla tabeli PozycjaWysylki
+    /// Implementacja obiektu encji dla tabeli PozycjaWysylki
     ///</summary>
     public class PozycjaWysylki : IdEntity
     {

@@ -5,7 +5,7 @@ using GalneRia.Entities.Interfaces;
 namespace GalneRia.Entities.OEM
 {
     ///<summary>
-    /// mplementacja obiektu encji dla tabeli Pracownik
+    /// Implementacja obiektu encji dla tabeli Pracownik
     ///</summary>
     public class Pracownik : IdEntity, UserAccountEntity
     {

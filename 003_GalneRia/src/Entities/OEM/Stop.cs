@@ -4,7 +4,7 @@ using GalneRia.Entities.Interfaces;
 namespace GalneRia.Entities.OEM
 {
     ///<summary>
-    /// mplementacja obiektu encji dla tabeli Stop
+    /// Implementacja obiektu encji dla tabeli Stop
     ///</summary>
     public class Stop : IdEntity
     {

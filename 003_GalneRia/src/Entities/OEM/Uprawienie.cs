@@ -3,7 +3,7 @@ using GalneRia.Entities.Interfaces;
 namespace GalneRia.Entities.OEM
 {
     ///<summary>
-    /// mplementacja obiektu encji dla tabeli Uprawnienie
+    /// Implementacja obiektu encji dla tabeli Uprawnienie
     ///</summary>
     public class Uprawienie : IdEntity
     {

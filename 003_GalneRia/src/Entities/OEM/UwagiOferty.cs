@@ -3,7 +3,7 @@ using GalneRia.Entities.Interfaces;
 namespace GalneRia.Entities.OEM
 {
     ///<summary>
-    /// mplementacja obiektu encji dla tabeli UwagiOferty
+    /// Implementacja obiektu encji dla tabeli UwagiOferty
     ///</summary>
     public class UwagiOferty : IdEntity
     {

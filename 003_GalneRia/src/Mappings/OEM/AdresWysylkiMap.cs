@@ -4,7 +4,7 @@ using GalneRia.Entities.OEM;
 
 namespace GalneRia.Mappings.OEM {
     /// <summary>
-    /// Client shipping address; the file name differs from the class name.
+    /// Client shipping address.
     /// </summary>
     class AdresWysylkiMap : ClassMap<AdresWysylki> {
         public AdresWysylkiMap()
