@@ -32,7 +32,7 @@ Public Class clsStop
 #Region "life&death"
     Public Sub New()
         ' Stored as the text "-1", which Save recognises by numeric comparison.
-        mvarId = CType(-1, String)
+        mvarId = "-1"
         mvarNazwa = String.Empty
     End Sub
 

@@ -105,17 +105,17 @@ Public Class clsTrMaterialProdukcyjny
     Public Sub New()
         mvarId = -1
         mvarSchematId = -1
-        ' CStr(-1) gives "-1", the same marker the loader uses for null text columns. A fresh
+        ' "-1" is the same marker the loader uses for null text columns. A fresh
         ' record and a loaded one with empty columns therefore look alike.
-        mvarWymiarMin = CStr(-1)
-        mvarWymiarMax = CStr(-1)
-        mvarIlosc = CStr(-1)
+        mvarWymiarMin = "-1"
+        mvarWymiarMax = "-1"
+        mvarIlosc = "-1"
         mvarPracownikId = -1
         mvarPakowanieId = -1
         mvarMaterialId = -1
-        ' CDate(Nothing) is Date.MinValue, which stands for "no creation date".
-        mvarDataUtworzenia = CDate(Nothing)
-        mvarWytrzymalosc = CStr(-1)
+        ' Nothing is Date.MinValue, which stands for "no creation date".
+        mvarDataUtworzenia = Nothing
+        mvarWytrzymalosc = "-1"
     End Sub
 
 
@@ -130,8 +130,8 @@ Public Class clsTrMaterialProdukcyjny
         ' If the database is closed or no row matches, only Id is set. The text fields then stay
         ' Nothing and the keys 0, not "-1" and -1.
         If lvarDbHolder.IsOpen Then
-            Dim RunerQuery As New BasicClasses.clsSqlRunner(lvarDbHolder, "queries_tracking", "cls_material_produkcyjny", 1, ErrorHandler)
-            With RunerQuery
+            Dim RunnerQuery As New BasicClasses.clsSqlRunner(lvarDbHolder, "queries_tracking", "cls_material_produkcyjny", 1, ErrorHandler)
+            With RunnerQuery
                 .AddParameter("p_id_material_produkcyjny", CStr(mvarId))
                 lvarReader = .ExecuteQuery()
             End With
@@ -161,15 +161,15 @@ Public Class clsTrMaterialProdukcyjny
 #Region "Methods"
     Public Sub Save(ByVal lvarDBHolder As BasicClasses.clsDataBase, ByRef ErrorHandler As BasicClasses.clsErrorHandler)
         Dim lvarReader As Odbc.OdbcDataReader
-        Dim RunerQuery As BasicClasses.clsSqlRunner
+        Dim RunnerQuery As BasicClasses.clsSqlRunner
         lvarReader = Nothing
 
         If lvarDBHolder.IsOpen Then
             ' Id -1 selects insert query 2 and takes the new key from its id column. Any other Id
             ' runs update query 3 with all fields.
             If (mvarId = -1) Then
-                RunerQuery = New BasicClasses.clsSqlRunner(lvarDBHolder, "queries_tracking", "cls_material_produkcyjny", 2, ErrorHandler)
-                With RunerQuery
+                RunnerQuery = New BasicClasses.clsSqlRunner(lvarDBHolder, "queries_tracking", "cls_material_produkcyjny", 2, ErrorHandler)
+                With RunnerQuery
                     .AddParameter("p_schemat_id", CStr(mvarSchematId))
                     .AddParameter("p_wymiar_min", mvarWymiarMin)
                     .AddParameter("p_wymiar_max", mvarWymiarMax)
@@ -190,8 +190,8 @@ Public Class clsTrMaterialProdukcyjny
                     Loop
                 End If
             Else
-                RunerQuery = New BasicClasses.clsSqlRunner(lvarDBHolder, "queries_tracking", "cls_material_produkcyjny", 3, ErrorHandler)
-                With RunerQuery
+                RunnerQuery = New BasicClasses.clsSqlRunner(lvarDBHolder, "queries_tracking", "cls_material_produkcyjny", 3, ErrorHandler)
+                With RunnerQuery
                     .AddParameter("p_id_material_produkcyjny", CStr(mvarId))
                     .AddParameter("p_schemat_id", CStr(mvarSchematId))
                     .AddParameter("p_wymiar_min", mvarWymiarMin)
@@ -216,8 +216,8 @@ Public Class clsTrMaterialProdukcyjny
 
         ' Delete keeps Id, so calling Save afterwards runs the update query for the removed key.
         If lvarDbHolder.IsOpen Then
-            Dim RunerQuery As New BasicClasses.clsSqlRunner(lvarDbHolder, "queries_tracking", "cls_material_produkcyjny", 4, ErrorHandler)
-            With RunerQuery
+            Dim RunnerQuery As New BasicClasses.clsSqlRunner(lvarDbHolder, "queries_tracking", "cls_material_produkcyjny", 4, ErrorHandler)
+            With RunnerQuery
                 .AddParameter("p_id_material_produkcyjny", CStr(mvarId))
                 lvarReader = .ExecuteQuery()
             End With

@@ -195,7 +195,7 @@ Public Class clsTrSchemat
                         .AddParameter("p_pracownik_zmiany_id", CStr(mvarPracownikZmianyId))
                         ' The marker "null" is sent as the bare word NULL. Any other value is
                         ' wrapped in single quotes, so the parameter arrives already quoted.
-                        .AddParameter("p_data_zmiany", CStr(IIf(mvarDataZmiany = "null", "NULL", "'" & mvarDataZmiany.ToString() & "'")))
+                        .AddParameter("p_data_zmiany", IIf(mvarDataZmiany = "null", "NULL", "'" & mvarDataZmiany.ToString() & "'"))
 
                         'execute the query
                         lvarOdbcReader = .ExecuteQuery
@@ -226,7 +226,7 @@ Public Class clsTrSchemat
                         .AddParameter("p_uwagi", mvarUwagi)
                         .AddParameter("p_ilosc", mvarIlosc)
                         .AddParameter("p_pracownik_zmiany_id", CStr(mvarPracownikZmianyId))
-                        .AddParameter("p_data_zmiany", CStr(IIf(mvarDataZmiany = "null", "NULL", "'" & mvarDataZmiany.ToString() & "'")))
+                        .AddParameter("p_data_zmiany", IIf(mvarDataZmiany = "null", "NULL", "'" & mvarDataZmiany.ToString() & "'"))
 
                         'execute the query
                         lvarOdbcReader = .ExecuteQuery

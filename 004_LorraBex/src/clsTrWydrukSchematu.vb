@@ -74,8 +74,6 @@ Public Class clsTrWydrukSchematu
     Public Shared Function UsunKlucz(ByVal lvarDbHolder As clsDataBase, ByRef ErrorHandler As clsErrorHandler, ByVal Klucz As String) As String
         Dim lvarOdbcReader As Odbc.OdbcDataReader = Nothing
 
-        Dim lvarWynik As String = String.Empty
-
         If lvarDbHolder.IsOpen() Then
             Dim lvarSqlRunner As clsSqlRunner
 
@@ -87,7 +85,7 @@ Public Class clsTrWydrukSchematu
             End With
             lvarOdbcReader.Close()
         End If
-        Return lvarWynik
+        Return String.Empty
     End Function
 #End Region
 End Class

@@ -199,7 +199,7 @@ Public Class clsTrZlecenie
                         .AddParameter("p_status_id", CStr(mvarStatusId))
                         ' Only the change date can be sent as NULL. A set value is wrapped in
                         ' single quotes.
-                        .AddParameter("p_data_zmiany", CStr(IIf(mvarDataZmiany = "null", "NULL", "'" & mvarDataZmiany.ToString() & "'")))
+                        .AddParameter("p_data_zmiany", IIf(mvarDataZmiany = "null", "NULL", "'" & mvarDataZmiany.ToString() & "'"))
 
                         'execute the query
                         lvarOdbcReader = .ExecuteQuery
@@ -231,7 +231,7 @@ Public Class clsTrZlecenie
                         .AddParameter("p_uwagi", mvarUwagi)
                         .AddParameter("p_data_zamowienia", CStr(mvarDataZamowienia))
                         .AddParameter("p_status_id", CStr(mvarStatusId))
-                        .AddParameter("p_data_zmiany", CStr(IIf(mvarDataZmiany = "null", "NULL", "'" & mvarDataZmiany.ToString() & "'")))
+                        .AddParameter("p_data_zmiany", IIf(mvarDataZmiany = "null", "NULL", "'" & mvarDataZmiany.ToString() & "'"))
 
                         'execute the query
                         lvarOdbcReader = .ExecuteQuery

@@ -61,7 +61,6 @@ Public Class clsWydrukSchematu
                                       ByRef ErrorHandler As clsErrorHandler, _
                                       ByVal Klucz As String) As String
         Dim lvarDataReader As OdbcDataReader = Nothing
-        Dim lvarKlucz As String = String.Empty
 
         If lvarDbHolder.IsOpen = True Then
             With New clsSqlRunner(lvarDbHolder, "queries_oem", "cls_tmp_wydruku_schematu", 2, ErrorHandler)
@@ -72,6 +71,6 @@ Public Class clsWydrukSchematu
         End If
         ' Always returns an empty string, so the result says nothing about whether the key existed
         ' or was removed.
-        UsunKlucz = lvarKlucz
+        UsunKlucz = String.Empty
     End Function
 End Class

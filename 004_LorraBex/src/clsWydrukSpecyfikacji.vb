@@ -65,7 +65,6 @@ Public Class clsWydrukSpecyfikacji
                                       ByRef ErrorHandler As clsErrorHandler, _
                                       ByVal Klucz As String) As String
         Dim lvarDataReader As OdbcDataReader = Nothing
-        Dim lvarKlucz As String = String.Empty
 
         If lvarDbHolder.IsOpen = True Then
             With New clsSqlRunner(lvarDbHolder, "queries_oem", "cls_tmp_wydruku_specyfikacji", 2, ErrorHandler)
@@ -76,6 +75,6 @@ Public Class clsWydrukSpecyfikacji
         End If
         ' Always returns an empty string, so callers cannot tell from it whether a key was
         ' removed.
-        UsunKlucz = lvarKlucz
+        UsunKlucz = String.Empty
     End Function
 End Class
