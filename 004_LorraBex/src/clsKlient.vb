@@ -223,7 +223,7 @@ Public Class clsKlient
     Public Sub New(ID As Integer, lvarDbHolder As clsDataBase, ByRef ErrorHandler As clsErrorHandler)
 
         Dim lvarSql As clsSqlRunner
-        Dim lvarDrZamowienie As OdbcDataReader = Nothing
+        Dim lvarDrKlient As OdbcDataReader = Nothing
 
         ' Id is stored before the database check. The object keeps the requested Id even when the
         ' database is closed or no row matches, and the other fields then stay Nothing, not empty.
@@ -237,35 +237,35 @@ Public Class clsKlient
 
             With lvarSql
                 .AddParameter("p_id_klient", mvarId)
-                lvarDrZamowienie = .ExecuteQuery()
+                lvarDrKlient = .ExecuteQuery()
             End With
 
-            If lvarDrZamowienie.HasRows() = True Then
+            If lvarDrKlient.HasRows() = True Then
 
                 ' Each row read overwrites the previous one, so if several rows come back the
                 ' fields hold the last.
-                Do While lvarDrZamowienie.Read()
+                Do While lvarDrKlient.Read()
 
                     ' A database NULL becomes an empty string. IIf evaluates both branches, so the
                     ' column is read twice whatever its value.
-                    mvarNazwaPelna = IIf(IsDBNull(lvarDrZamowienie.Item("nazwa_pelna")), String.Empty, lvarDrZamowienie.Item("nazwa_pelna"))
-                    mvarNazwaSkrocona = IIf(IsDBNull(lvarDrZamowienie.Item("nazwa_skrocona")), String.Empty, lvarDrZamowienie.Item("nazwa_skrocona"))
-                    mvarUlica = IIf(IsDBNull(lvarDrZamowienie.Item("ulica")), String.Empty, lvarDrZamowienie.Item("ulica"))
-                    mvarNumer = IIf(IsDBNull(lvarDrZamowienie.Item("numer")), String.Empty, lvarDrZamowienie.Item("numer"))
-                    mvarKodPocztowy = IIf(IsDBNull(lvarDrZamowienie.Item("kod_pocztowy")), String.Empty, lvarDrZamowienie.Item("kod_pocztowy"))
-                    mvarMiejscowosc = IIf(IsDBNull(lvarDrZamowienie.Item("miejscowosc")), String.Empty, lvarDrZamowienie.Item("miejscowosc"))
-                    mvarKraj = IIf(IsDBNull(lvarDrZamowienie.Item("kraj")), String.Empty, lvarDrZamowienie.Item("kraj"))
-                    mvarTelefon = IIf(IsDBNull(lvarDrZamowienie.Item("telefon")), String.Empty, lvarDrZamowienie.Item("telefon"))
-                    mvarEmail = IIf(IsDBNull(lvarDrZamowienie.Item("e_mail")), String.Empty, lvarDrZamowienie.Item("e_mail"))
-                    mvarNip = IIf(IsDBNull(lvarDrZamowienie.Item("nip")), String.Empty, lvarDrZamowienie.Item("nip"))
-                    mvarEtykieta = IIf(IsDBNull(lvarDrZamowienie.Item("etykieta")), String.Empty, lvarDrZamowienie.Item("etykieta"))
-                    mvarWysylka = IIf(IsDBNull(lvarDrZamowienie.Item("wysylka")), String.Empty, lvarDrZamowienie.Item("wysylka"))
-                    mvarTerminPlatnosci = IIf(IsDBNull(lvarDrZamowienie.Item("termin_platnosci")), String.Empty, lvarDrZamowienie.Item("termin_platnosci"))
-                    mvarUwagi = IIf(IsDBNull(lvarDrZamowienie.Item("uwagi")), String.Empty, lvarDrZamowienie.Item("uwagi"))
+                    mvarNazwaPelna = IIf(IsDBNull(lvarDrKlient.Item("nazwa_pelna")), String.Empty, lvarDrKlient.Item("nazwa_pelna"))
+                    mvarNazwaSkrocona = IIf(IsDBNull(lvarDrKlient.Item("nazwa_skrocona")), String.Empty, lvarDrKlient.Item("nazwa_skrocona"))
+                    mvarUlica = IIf(IsDBNull(lvarDrKlient.Item("ulica")), String.Empty, lvarDrKlient.Item("ulica"))
+                    mvarNumer = IIf(IsDBNull(lvarDrKlient.Item("numer")), String.Empty, lvarDrKlient.Item("numer"))
+                    mvarKodPocztowy = IIf(IsDBNull(lvarDrKlient.Item("kod_pocztowy")), String.Empty, lvarDrKlient.Item("kod_pocztowy"))
+                    mvarMiejscowosc = IIf(IsDBNull(lvarDrKlient.Item("miejscowosc")), String.Empty, lvarDrKlient.Item("miejscowosc"))
+                    mvarKraj = IIf(IsDBNull(lvarDrKlient.Item("kraj")), String.Empty, lvarDrKlient.Item("kraj"))
+                    mvarTelefon = IIf(IsDBNull(lvarDrKlient.Item("telefon")), String.Empty, lvarDrKlient.Item("telefon"))
+                    mvarEmail = IIf(IsDBNull(lvarDrKlient.Item("e_mail")), String.Empty, lvarDrKlient.Item("e_mail"))
+                    mvarNip = IIf(IsDBNull(lvarDrKlient.Item("nip")), String.Empty, lvarDrKlient.Item("nip"))
+                    mvarEtykieta = IIf(IsDBNull(lvarDrKlient.Item("etykieta")), String.Empty, lvarDrKlient.Item("etykieta"))
+                    mvarWysylka = IIf(IsDBNull(lvarDrKlient.Item("wysylka")), String.Empty, lvarDrKlient.Item("wysylka"))
+                    mvarTerminPlatnosci = IIf(IsDBNull(lvarDrKlient.Item("termin_platnosci")), String.Empty, lvarDrKlient.Item("termin_platnosci"))
+                    mvarUwagi = IIf(IsDBNull(lvarDrKlient.Item("uwagi")), String.Empty, lvarDrKlient.Item("uwagi"))
 
                 Loop
             End If
-            lvarDrZamowienie.Close()
+            lvarDrKlient.Close()
         End If
 
     End Sub
@@ -405,7 +405,7 @@ Public Class clsKlient
 
         Dim lvarSql As clsSqlRunner
         Dim lvarDrKlient As OdbcDataReader = Nothing
-        Dim lvarDtOsoby As DataTable
+        Dim lvarDtAdresy As DataTable
 
         If lvarDbHolder.IsOpen() = True Then
 
@@ -415,14 +415,14 @@ Public Class clsKlient
             End With
 
             If lvarDrKlient.HasRows() = True Then
-                lvarDtOsoby = New DataTable
-                lvarDtOsoby.Load(lvarDrKlient)
+                lvarDtAdresy = New DataTable
+                lvarDtAdresy.Load(lvarDrKlient)
             End If
             lvarDrKlient.Close()
 
         End If
 
-        Return lvarDtOsoby
+        Return lvarDtAdresy
 
     End Function
 

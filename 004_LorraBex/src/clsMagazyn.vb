@@ -48,7 +48,7 @@ Public Class clsMagazyn
     Public Sub New(ID As Integer, lvarDbHolder As clsDataBase, ByRef ErrorHandler As clsErrorHandler)
 
         Dim lvarSql As clsSqlRunner
-        Dim lvarDradres_wysylki As OdbcDataReader = Nothing
+        Dim lvarDrMagazyn As OdbcDataReader = Nothing
 
         ' Id is kept even when no row matches or the database is closed. Nazwa then stays Nothing.
         mvarId = ID
@@ -59,21 +59,21 @@ Public Class clsMagazyn
             lvarSql = New clsSqlRunner(lvarDbHolder, "queries_oem", "cls_magazyn", 1, ErrorHandler)
             With lvarSql
                 .AddParameter("p_id_magazyn", mvarId)
-                lvarDradres_wysylki = .ExecuteQuery()
+                lvarDrMagazyn = .ExecuteQuery()
             End With
 
 
-            If lvarDradres_wysylki.HasRows() = True Then
+            If lvarDrMagazyn.HasRows() = True Then
 
-                Do While lvarDradres_wysylki.Read()
+                Do While lvarDrMagazyn.Read()
 
                     ' A NULL name becomes an empty string. If several rows come back, the last one
                     ' wins.
-                    mvarNazwa = IIf(IsDBNull(lvarDradres_wysylki.Item("nazwa")), "", lvarDradres_wysylki.Item("nazwa"))
+                    mvarNazwa = IIf(IsDBNull(lvarDrMagazyn.Item("nazwa")), "", lvarDrMagazyn.Item("nazwa"))
 
                 Loop
             End If
-            lvarDradres_wysylki.Close()
+            lvarDrMagazyn.Close()
         End If
 
     End Sub

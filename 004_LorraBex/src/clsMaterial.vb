@@ -4,7 +4,7 @@
 ''' </summary>
 Public Class clsMaterial
   Private mvarId As Integer
-  Private mvarGatunkeId As Integer
+  Private mvarGatunekId As Integer
   Private mvarDostawcaId As String
   ''' <summary>
   ''' Dimensions, strength, elongation, quantity and price are kept as strings and passed to the
@@ -30,10 +30,10 @@ Public Class clsMaterial
 
   Public Property GatunkeId As Integer
     Get
-      GatunkeId = mvarGatunkeId
+      GatunkeId = mvarGatunekId
     End Get
     Set
-      mvarGatunkeId = Value
+      mvarGatunekId = Value
     End Set
   End Property
 
@@ -132,7 +132,7 @@ Public Class clsMaterial
     ' These defaults apply only to this constructor. The loading constructor leaves fields at the
     ' type defaults when no row is found.
     mvarId = -1
-    mvarGatunkeId = -1
+    mvarGatunekId = -1
     ' This is the four-letter text "null", not a database null, and Save sends it as written.
     mvarDostawcaId = "null"
     mvarDataUtworzenia = Today.Date
@@ -151,7 +151,7 @@ Public Class clsMaterial
                  Ilosc As String, Cena As String, WalutaId As String)
 
     mvarId = Id
-    mvarGatunkeId = GatunekId
+    mvarGatunekId = GatunekId
     mvarDostawcaId = DostawcaId
     mvarDataUtworzenia = DataUtworzenia
     mvarWymiar = Wymiar
@@ -195,7 +195,7 @@ Public Class clsMaterial
         ' If several rows come back, the last one wins.
         While (objReader.Read())
 
-          mvarGatunkeId = IIf(IsDBNull(objReader("gatunek_id")), -1, objReader("gatunek_id"))
+          mvarGatunekId = IIf(IsDBNull(objReader("gatunek_id")), -1, objReader("gatunek_id"))
           mvarDostawcaId = IIf(IsDBNull(objReader("dostawca_id")), "null", objReader("dostawca_id"))
           mvarDataUtworzenia = IIf(IsDBNull(objReader("data_utworzenia")), Nothing, objReader("data_utworzenia"))
           ' A database null becomes -1 here, stored as the text "-1". That differs from the "0.0"
@@ -236,7 +236,7 @@ Public Class clsMaterial
         objSqlRunner = New BasicClasses.clsSqlRunner(lvarDBHolder, "queries_oem", "cls_material", 2, ErrorHandler)
 
         With objSqlRunner
-          .AddParameter("p_gatunek_id", mvarGatunkeId)
+          .AddParameter("p_gatunek_id", mvarGatunekId)
           .AddParameter("p_dostawca_id", mvarDostawcaId)
           .AddParameter("p_data_utworzenia", mvarDataUtworzenia)
           .AddParameter("p_wymiar", mvarWymiar)
@@ -265,7 +265,7 @@ Public Class clsMaterial
 
         With objSqlRunner
           .AddParameter("p_id_material", mvarId)
-          .AddParameter("p_gatunek_id", mvarGatunkeId)
+          .AddParameter("p_gatunek_id", mvarGatunekId)
           .AddParameter("p_dostawca_id", mvarDostawcaId)
           .AddParameter("p_data_utworzenia", mvarDataUtworzenia)
           .AddParameter("p_wymiar", mvarWymiar)

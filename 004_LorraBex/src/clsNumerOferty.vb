@@ -24,7 +24,7 @@ Public Class clsNumerOferty
   ''' </summary>
   Public Shared Function PobierzNumerOferty(lvarDbHolder As BasicClasses.clsDataBase, _
                                             ByRef ErrorHandler As BasicClasses.clsErrorHandler) As String
-    Dim objSqlRUnner As BasicClasses.clsSqlRunner
+    Dim objSqlRunner As BasicClasses.clsSqlRunner
     Dim objReader As Odbc.OdbcDataReader
 
     Dim Numer As String = ""
@@ -33,9 +33,9 @@ Public Class clsNumerOferty
 
     If lvarDbHolder.IsOpen Then
 
-      objSqlRUnner = New BasicClasses.clsSqlRunner(lvarDbHolder, "SELECT * FROM oem.pobierz_numer_oferty()", ErrorHandler)
+      objSqlRunner = New BasicClasses.clsSqlRunner(lvarDbHolder, "SELECT * FROM oem.pobierz_numer_oferty()", ErrorHandler)
 
-      With objSqlRUnner
+      With objSqlRunner
         objReader = .ExecuteQuery()
       End With
 

@@ -81,12 +81,12 @@ Public Class clsPaczkiWysylki
         mvarFirmaKurierskaId = -1
     End Sub
 
-    Public Sub New(ByVal Id As Integer, ByVal WysylkaId As Integer, ByVal Waga As String, ByVal NumerListuPrzewozowego As String, ByVal FirmaKurierskId As Integer)
+    Public Sub New(ByVal Id As Integer, ByVal WysylkaId As Integer, ByVal Waga As String, ByVal NumerListuPrzewozowego As String, ByVal FirmaKurierskaId As Integer)
         mvarId = Id
         mvarWysylkaId = WysylkaId
         mvarWaga = Waga
         mvarNumerListuPrzewozowego = NumerListuPrzewozowego
-        mvarFirmaKurierskaId = FirmaKurierskId
+        mvarFirmaKurierskaId = FirmaKurierskaId
     End Sub
 
 #End Region
@@ -191,7 +191,7 @@ Public Class clsPaczkiWysylki
 
 #End Region
 
-#Region "ShardFunctions"
+#Region "SharedFunctions"
 
     ''' <summary>
     ''' Returns every parcel through query 5, not only those of one shipment. Nothing is returned

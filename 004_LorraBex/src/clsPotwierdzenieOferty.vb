@@ -45,13 +45,13 @@ Public Class clsPotwierdzenieOferty
         End Set
     End Property
 
-    Private mvarInfomacje As String
+    Private mvarInformacje As String
     Public Property Informacje() As String
         Get
-            Return mvarInfomacje
+            Return mvarInformacje
         End Get
         Set(ByVal value As String)
-            mvarInfomacje = value
+            mvarInformacje = value
         End Set
     End Property
 
@@ -73,7 +73,7 @@ Public Class clsPotwierdzenieOferty
         mvarId = -1
         mvarOfertaId = -1
         mvarPracownikId = -1
-        mvarInfomacje = String.Empty
+        mvarInformacje = String.Empty
         ' The date defaults to the moment the object is created, not the moment it is saved, so
         ' set DataPotwierdzenia before Save if the two should differ.
         mvarDataPotwierdzenia = Now()
@@ -84,7 +84,7 @@ Public Class clsPotwierdzenieOferty
         mvarId = Id
         mvarOfertaId = OfertaId
         mvarPracownikId = PracownikId
-        mvarInfomacje = Informacje
+        mvarInformacje = Informacje
         mvarDataPotwierdzenia = DataPotwierdzenia
 
     End Sub
@@ -118,7 +118,7 @@ Public Class clsPotwierdzenieOferty
                     ' NULL ids become -1 and NULL text becomes an empty string.
                     mvarOfertaId = IIf(IsDBNull(lvarReader.Item("oferta_id")), -1, lvarReader.Item("oferta_id"))
                     mvarPracownikId = IIf(IsDBNull(lvarReader.Item("pracownik_id")), -1, lvarReader.Item("pracownik_id"))
-                    mvarInfomacje = IIf(IsDBNull(lvarReader.Item("informacje")), String.Empty, lvarReader.Item("informacje"))
+                    mvarInformacje = IIf(IsDBNull(lvarReader.Item("informacje")), String.Empty, lvarReader.Item("informacje"))
                     mvarDataPotwierdzenia = IIf(IsDBNull(lvarReader.Item("data_potwierdzenia")), Nothing, lvarReader.Item("data_potwierdzenia"))
                 End While
             End If
@@ -142,7 +142,7 @@ Public Class clsPotwierdzenieOferty
                 With lvarRunner
                     .AddParameter("p_oferta_id", mvarOfertaId)
                     .AddParameter("p_pracownik_id", mvarPracownikId)
-                    .AddParameter("p_informacje", mvarInfomacje)
+                    .AddParameter("p_informacje", mvarInformacje)
                     ' The full Date value is passed, time of day included.
                     .AddParameter("p_data_potwierdzenia", mvarDataPotwierdzenia)
                     lvarReader = .ExecuteQuery
@@ -160,7 +160,7 @@ Public Class clsPotwierdzenieOferty
                     .AddParameter("p_id_potwierdzenie_oferty", mvarId)
                     .AddParameter("p_oferta_id", mvarOfertaId)
                     .AddParameter("p_pracownik_id", mvarPracownikId)
-                    .AddParameter("p_informacje", mvarInfomacje)
+                    .AddParameter("p_informacje", mvarInformacje)
                     .AddParameter("p_data_potwierdzenia", mvarDataPotwierdzenia)
                     lvarReader = .ExecuteQuery
                 End With

@@ -7,8 +7,8 @@ Public Class clsPotwierdzenieZlecenia
 
 
 	Private mvarId As Integer 'local copy
-	Private mvarZleceniaId As Integer 'local copy
-	Private mvarInfomacje As String 'local copy
+	Private mvarZlecenieId As Integer 'local copy
+	Private mvarInformacje As String 'local copy
 
 
 	Public Property Id() As Integer
@@ -22,19 +22,19 @@ Public Class clsPotwierdzenieZlecenia
 
 	Public Property ZlecenieId() As Integer
 		Get
-			ZlecenieId = mvarZleceniaId
+			ZlecenieId = mvarZlecenieId
 		End Get
 		Set(ByVal value As Integer)
-			mvarZleceniaId = value
+			mvarZlecenieId = value
 		End Set
 	End Property
 
 	Public Property Informacje() As String
 		Get
-			Informacje = mvarInfomacje
+			Informacje = mvarInformacje
 		End Get
 		Set(ByVal value As String)
-			mvarInfomacje = value
+			mvarInformacje = value
 		End Set
 	End Property
 
@@ -44,14 +44,14 @@ Public Class clsPotwierdzenieZlecenia
 	''' </summary>
 	Public Sub New()
 		mvarId = -1
-		mvarZleceniaId = -1
-		mvarInfomacje = String.Empty
+		mvarZlecenieId = -1
+		mvarInformacje = String.Empty
 	End Sub
 
-	Public Sub New(Id As Integer, ZleceniaId As Integer, Informacje As String)
+	Public Sub New(Id As Integer, ZlecenieId As Integer, Informacje As String)
 		mvarId = Id
-		mvarZleceniaId = ZleceniaId
-		mvarInfomacje = Informacje
+		mvarZlecenieId = ZlecenieId
+		mvarInformacje = Informacje
 	End Sub
 
 	'------------------------------------------------------------
@@ -73,8 +73,8 @@ Public Class clsPotwierdzenieZlecenia
 			If lvarOdbcDataReader.HasRows Then
 				' If several rows come back, the values from the last one are kept.
 				Do While lvarOdbcDataReader.Read
-					mvarZleceniaId = IIf(IsDBNull(lvarOdbcDataReader("zlecenie_id")), -1, lvarOdbcDataReader("zlecenie_id"))
-					mvarInfomacje = IIf(IsDBNull(lvarOdbcDataReader("informacje")), String.Empty, lvarOdbcDataReader("informacje"))
+					mvarZlecenieId = IIf(IsDBNull(lvarOdbcDataReader("zlecenie_id")), -1, lvarOdbcDataReader("zlecenie_id"))
+					mvarInformacje = IIf(IsDBNull(lvarOdbcDataReader("informacje")), String.Empty, lvarOdbcDataReader("informacje"))
 
 				Loop
 			End If
@@ -91,8 +91,8 @@ Public Class clsPotwierdzenieZlecenia
 			If mvarId = -1 Then
 				Dim SqlRunner As New BasicClasses.clsSqlRunner(lvarDBHolder, "queries_oem", "cls_potwierdzenie_zlecenia", 2, ErrorHandler)
 				With SqlRunner
-					.AddParameter("p_zlecenie_id", mvarZleceniaId)
-					.AddParameter("p_informacje", mvarInfomacje)
+					.AddParameter("p_zlecenie_id", mvarZlecenieId)
+					.AddParameter("p_informacje", mvarInformacje)
 
 					lvarOdbcDataReader = .ExecuteQuery()
 				End With
@@ -107,8 +107,8 @@ Public Class clsPotwierdzenieZlecenia
 				Dim SqlRunner As New BasicClasses.clsSqlRunner(lvarDBHolder, "queries_oem", "cls_potwierdzenie_zlecenia", 3, ErrorHandler)
 				With SqlRunner
 					.AddParameter("p_id_potwierdzenie_zlecenia", mvarId)
-					.AddParameter("p_zlecenie_id", mvarZleceniaId)
-					.AddParameter("p_informacje", mvarInfomacje)
+					.AddParameter("p_zlecenie_id", mvarZlecenieId)
+					.AddParameter("p_informacje", mvarInformacje)
 
 					lvarOdbcDataReader = .ExecuteQuery()
 				End With

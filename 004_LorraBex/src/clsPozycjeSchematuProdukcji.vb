@@ -103,11 +103,11 @@ Public Class clsPozycjeSchematuProdukcji
 
   ''' <summary>
   ''' The numbers become text through VB conversion, so the dimensions follow the current culture's
-  ''' number format. Informacje is stored as Uwagi.
+  ''' number format.
   ''' </summary>
   Public Sub New(ByVal Id As Integer, ByVal SchematProdukcjiId As Integer, _
     ByVal WymiarWejsciowy As Double, ByVal WymiarKoncowy As Double, ByVal PracownikId As String, _
-    ByVal PakowanieId As Integer, ByVal Informacje As String, ByVal GrupaMaszynyId As Integer)
+    ByVal PakowanieId As Integer, ByVal Uwagi As String, ByVal GrupaMaszynyId As Integer)
 
     mvarId = Id
     mvarSchematProdukcjiId = SchematProdukcjiId
@@ -115,7 +115,7 @@ Public Class clsPozycjeSchematuProdukcji
     mvarWymiarKoncowy = WymiarKoncowy
     mvarPracownikId = PracownikId
     mvarPakowanieId = PakowanieId
-    mvarUwagi = Informacje
+    mvarUwagi = Uwagi
     mvarGrupaMaszynyId = GrupaMaszynyId
   End Sub
 

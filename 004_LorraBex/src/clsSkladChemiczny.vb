@@ -7,7 +7,7 @@ Imports System.Data.Odbc
 ''' </summary>
 Public Class clsSkladChemiczny
     Private mvarId As String
-    Private mvarWarosc As String
+    Private mvarWartosc As String
     Private mvarSkladId As Integer
     Private mvarMaterialId As Integer
 
@@ -22,10 +22,10 @@ Public Class clsSkladChemiczny
 
     Public Property Wartosc() As String
         Get
-            Wartosc = mvarWarosc
+            Wartosc = mvarWartosc
         End Get
         Set(ByVal value As String)
-            mvarWarosc = value
+            mvarWartosc = value
         End Set
     End Property
 
@@ -51,18 +51,17 @@ Public Class clsSkladChemiczny
         mvarId = -1
         ' The -1 is converted to the text "-1", so a new record's Wartosc reads "-1" until it is
         ' set.
-        mvarWarosc = -1
+        mvarWartosc = -1
         mvarSkladId = -1
         mvarMaterialId = -1
     End Sub
 
     ''' <summary>
-    ''' Builds the object with no database call, and the Nazwa argument becomes Wartosc. Pass "-1"
-    ''' as Id to make Save insert.
+    ''' Builds the object with no database call. Pass "-1" as Id to make Save insert.
     ''' </summary>
-    Public Sub New(ByVal Id As String, ByVal Nazwa As String, ByVal SkladId As Integer, ByVal MaterialId As Integer)
+    Public Sub New(ByVal Id As String, ByVal Wartosc As String, ByVal SkladId As Integer, ByVal MaterialId As Integer)
         mvarId = Id
-        mvarWarosc = Nazwa
+        mvarWartosc = Wartosc
         mvarSkladId = SkladId
         mvarMaterialId = MaterialId
     End Sub
@@ -82,7 +81,7 @@ Public Class clsSkladChemiczny
             End With
             If lvarReader.HasRows Then
                 While lvarReader.Read()
-                    mvarWarosc = IIf(IsDBNull(lvarReader.Item("wartosc")), String.Empty, lvarReader.Item("wartosc"))
+                    mvarWartosc = IIf(IsDBNull(lvarReader.Item("wartosc")), String.Empty, lvarReader.Item("wartosc"))
                     mvarSkladId = IIf(IsDBNull(lvarReader.Item("sklad_id")), -1, lvarReader.Item("sklad_id"))
                     mvarMaterialId = IIf(IsDBNull(lvarReader.Item("material_id")), -1, lvarReader.Item("material_id"))
                 End While
@@ -99,7 +98,7 @@ Public Class clsSkladChemiczny
             ' through query 3.
             If mvarId = -1 Then
                 With New clsSqlRunner(lvarDBHolder, "queries_oem", "cls_sklad_chemiczny", 2, ErrorHandler)
-                    .AddParameter("p_wartosc", mvarWarosc)
+                    .AddParameter("p_wartosc", mvarWartosc)
                     .AddParameter("p_sklad_id", mvarSkladId)
                     .AddParameter("p_material_id", mvarMaterialId)
                     lvarReader = .ExecuteQuery
@@ -114,7 +113,7 @@ Public Class clsSkladChemiczny
             Else
                 With New clsSqlRunner(lvarDBHolder, "queries_oem", "cls_sklad_chemiczny", 3, ErrorHandler)
                     .AddParameter("p_id_sklad_chemiczny", mvarId)
-                    .AddParameter("p_wartosc", mvarWarosc)
+                    .AddParameter("p_wartosc", mvarWartosc)
                     .AddParameter("p_sklad_id", mvarSkladId)
                     .AddParameter("p_material_id", mvarMaterialId)
                     lvarReader = .ExecuteQuery

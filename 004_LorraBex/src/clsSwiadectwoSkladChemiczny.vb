@@ -58,13 +58,13 @@ Public Class clsSwiadectwoSkladChemiczny
     End Sub
     Public Sub New(ByVal Id As String,
                    ByVal SwiadectwoId As Integer,
-                   ByVal Pierwisatek As Integer,
+                   ByVal PierwiastekId As Integer,
                    ByVal Wartosc As Double,
                    ByVal Wytrzymalosc As Double,
                    ByVal Procent As Double)
         mvarId = Id
         mvarSwiadectwoId = SwiadectwoId
-        mvarPierwiastekId = Pierwisatek
+        mvarPierwiastekId = PierwiastekId
         ' The Double is stored in its text form, so 0.25 becomes "0.25".
         mvarWartosc = Wartosc
 

@@ -35,7 +35,7 @@ Public Class clsTrDrut
     Private mvarWymiarMin As String = String.Empty 'local copy 
     Private mvarWymiarMax As String = String.Empty
     Private mvarUwagi As String = String.Empty
-    Private mvarOpcjeId As Integer = -1
+    Private mvarOpcjaId As Integer = -1
     Private mvarParametrMaszyny As String = String.Empty
 
     Public Property Id() As Integer
@@ -158,12 +158,12 @@ Public Class clsTrDrut
     Public Property OpcjaId() As Integer
         Get
 
-            OpcjaId = mvarOpcjeId
+            OpcjaId = mvarOpcjaId
 
         End Get
         Set(ByVal value As Integer)
 
-            mvarOpcjeId = value
+            mvarOpcjaId = value
 
         End Set
     End Property
@@ -191,7 +191,7 @@ Public Class clsTrDrut
     ''' </summary>
     Public Sub New(ByVal Id As Integer, ByVal DataUtworzenia As Date, ByVal PozycjeSchematuProdukcjiId As Integer, ByVal PracownikId As Integer,
             ByVal MaszynaId As Integer, ByVal PakowanieId As Integer, ByVal WymiarMin As String, ByVal WymiarMax As String,
-                   ByVal Uwagi As String, ByVal OpcjeId As Integer, ByVal ParametrMaszyny As String)
+                   ByVal Uwagi As String, ByVal OpcjaId As Integer, ByVal ParametrMaszyny As String)
 
         mvarId = Id
         mvarDataUtworzenia = DataUtworzenia
@@ -202,7 +202,7 @@ Public Class clsTrDrut
         mvarWymiarMin = WymiarMin
         mvarWymiarMax = WymiarMax
         mvarUwagi = Uwagi
-        mvarOpcjeId = OpcjeId
+        mvarOpcjaId = OpcjaId
         mvarParametrMaszyny = ParametrMaszyny
 
     End Sub
@@ -239,7 +239,7 @@ Public Class clsTrDrut
                     mvarWymiarMin = IIf(IsDBNull(MyReader.Item("wymiar_min")), String.Empty, MyReader.Item("wymiar_min"))
                     mvarWymiarMax = IIf(IsDBNull(MyReader.Item("wymiar_max")), String.Empty, MyReader.Item("wymiar_max"))
                     mvarUwagi = IIf(IsDBNull(MyReader.Item("uwagi")), String.Empty, MyReader.Item("uwagi"))
-                    mvarOpcjeId = IIf(IsDBNull(MyReader.Item("opcja_id")), -1, MyReader.Item("opcja_id"))
+                    mvarOpcjaId = IIf(IsDBNull(MyReader.Item("opcja_id")), -1, MyReader.Item("opcja_id"))
                     mvarParametrMaszyny = IIf(IsDBNull(MyReader.Item("parametr_maszyny")), String.Empty, MyReader.Item("parametr_maszyny"))
 
                 End While
@@ -271,7 +271,7 @@ Public Class clsTrDrut
                     .AddParameter("p_wymiar_min", mvarWymiarMin)
                     .AddParameter("p_wymiar_max", mvarWymiarMax)
                     .AddParameter("p_uwagi", mvarUwagi)
-                    .AddParameter("p_opcja_id", mvarOpcjeId)
+                    .AddParameter("p_opcja_id", mvarOpcjaId)
                     .AddParameter("p_parametr_maszyny", mvarParametrMaszyny)
                     MyReader = .ExecuteQuery()
                 End With
@@ -298,7 +298,7 @@ Public Class clsTrDrut
                     .AddParameter("p_wymiar_min", mvarWymiarMin)
                     .AddParameter("p_wymiar_max", mvarWymiarMax)
                     .AddParameter("p_uwagi", mvarUwagi)
-                    .AddParameter("p_opcja_id", mvarOpcjeId)
+                    .AddParameter("p_opcja_id", mvarOpcjaId)
                     .AddParameter("p_parametr_maszyny", mvarParametrMaszyny)
                     MyReader = .ExecuteQuery()
                 End With

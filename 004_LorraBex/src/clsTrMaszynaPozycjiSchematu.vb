@@ -76,8 +76,8 @@ Public Class clsTrMaszynaPozycjiSchematu
         ' With a closed database nothing is read and only Id is set. The other fields keep .NET
         ' defaults (0 and False), not -1.
         If lvarDbHolder.IsOpen Then
-            Dim RunerQuery As New BasicClasses.clsSqlRunner(lvarDbHolder, "queries_tracking", "cls_maszyna_pozycji_schematu", 1, ErrorHandler)
-            With RunerQuery
+            Dim RunnerQuery As New BasicClasses.clsSqlRunner(lvarDbHolder, "queries_tracking", "cls_maszyna_pozycji_schematu", 1, ErrorHandler)
+            With RunnerQuery
                 .AddParameter("p_id_maszyna_pozycji_schematu", CStr(mvarId))
                 lvarReader = .ExecuteQuery()
             End With
@@ -101,14 +101,14 @@ Public Class clsTrMaszynaPozycjiSchematu
 #Region "Methods"
     Public Sub Save(ByVal lvarDBHolder As BasicClasses.clsDataBase, ByRef ErrorHandler As BasicClasses.clsErrorHandler)
         Dim lvarReader As Odbc.OdbcDataReader
-        Dim RunerQuery As BasicClasses.clsSqlRunner
+        Dim RunnerQuery As BasicClasses.clsSqlRunner
         lvarReader = Nothing
 
         If lvarDBHolder.IsOpen Then
             ' Id -1 selects insert query 2. Any other Id updates the row through query 3.
             If (mvarId = -1) Then
-                RunerQuery = New BasicClasses.clsSqlRunner(lvarDBHolder, "queries_tracking", "cls_maszyna_pozycji_schematu", 2, ErrorHandler)
-                With RunerQuery
+                RunnerQuery = New BasicClasses.clsSqlRunner(lvarDBHolder, "queries_tracking", "cls_maszyna_pozycji_schematu", 2, ErrorHandler)
+                With RunnerQuery
                     .AddParameter("p_pozycje_schematu_id", CStr(mvarPozycjeSchematuProdukcjiId))
                     .AddParameter("p_maszyna_id", CStr(mvarMaszynaId))
                     ' CStr of a Boolean gives "True" or "False", so the query receives text, not 1
@@ -124,8 +124,8 @@ Public Class clsTrMaszynaPozycjiSchematu
                     Loop
                 End If
             Else
-                RunerQuery = New BasicClasses.clsSqlRunner(lvarDBHolder, "queries_tracking", "cls_maszyna_pozycji_schematu", 3, ErrorHandler)
-                With RunerQuery
+                RunnerQuery = New BasicClasses.clsSqlRunner(lvarDBHolder, "queries_tracking", "cls_maszyna_pozycji_schematu", 3, ErrorHandler)
+                With RunnerQuery
                     .AddParameter("p_id_maszyna_pozycji_schematu", CStr(mvarId))
                     .AddParameter("p_pozycje_schematu_id", CStr(mvarPozycjeSchematuProdukcjiId))
                     .AddParameter("p_maszyna_id", CStr(mvarMaszynaId))
@@ -145,8 +145,8 @@ Public Class clsTrMaszynaPozycjiSchematu
         ' Delete leaves Id unchanged, so a later Save on this object runs the update query against
         ' the removed key.
         If lvarDbHolder.IsOpen Then
-            Dim RunerQuery As New BasicClasses.clsSqlRunner(lvarDbHolder, "queries_tracking", "cls_maszyna_pozycji_schematu", 4, ErrorHandler)
-            With RunerQuery
+            Dim RunnerQuery As New BasicClasses.clsSqlRunner(lvarDbHolder, "queries_tracking", "cls_maszyna_pozycji_schematu", 4, ErrorHandler)
+            With RunnerQuery
                 .AddParameter("p_id_maszyna_pozycji_schematu", CStr(mvarId))
                 lvarReader = .ExecuteQuery()
             End With

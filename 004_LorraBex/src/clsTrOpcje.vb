@@ -52,8 +52,8 @@ Public Class clsTrOpcje
         ' With a closed database or no matching row, only Id is set. Nazwa then stays Nothing, not
         ' String.Empty as in the empty constructor.
         If lvarDbHolder.IsOpen Then
-            Dim RunerQuery As New BasicClasses.clsSqlRunner(lvarDbHolder, "queries_tracking", "cls_opcja", 1, ErrorHandler)
-            With RunerQuery
+            Dim RunnerQuery As New BasicClasses.clsSqlRunner(lvarDbHolder, "queries_tracking", "cls_opcja", 1, ErrorHandler)
+            With RunnerQuery
                 .AddParameter("p_id_opcja", CStr(mvarId))
                 lvarReader = .ExecuteQuery()
             End With
@@ -73,15 +73,15 @@ Public Class clsTrOpcje
 #Region "Methods"
     Public Sub Save(ByVal lvarDBHolder As BasicClasses.clsDataBase, ByRef ErrorHandler As BasicClasses.clsErrorHandler)
         Dim lvarReader As Odbc.OdbcDataReader
-        Dim RunerQuery As BasicClasses.clsSqlRunner
+        Dim RunnerQuery As BasicClasses.clsSqlRunner
         lvarReader = Nothing
 
         If lvarDBHolder.IsOpen Then
             ' The insert query must return the new key in a column named id. Otherwise Id stays -1
             ' and the next Save inserts again.
             If (mvarId = -1) Then
-                RunerQuery = New BasicClasses.clsSqlRunner(lvarDBHolder, "queries_tracking", "cls_opcja", 2, ErrorHandler)
-                With RunerQuery
+                RunnerQuery = New BasicClasses.clsSqlRunner(lvarDBHolder, "queries_tracking", "cls_opcja", 2, ErrorHandler)
+                With RunnerQuery
                     .AddParameter("p_nazwa", mvarNazwa)
                     lvarReader = .ExecuteQuery()
                 End With
@@ -91,8 +91,8 @@ Public Class clsTrOpcje
                     Loop
                 End If
             Else
-                RunerQuery = New BasicClasses.clsSqlRunner(lvarDBHolder, "queries_tracking", "cls_opcja", 3, ErrorHandler)
-                With RunerQuery
+                RunnerQuery = New BasicClasses.clsSqlRunner(lvarDBHolder, "queries_tracking", "cls_opcja", 3, ErrorHandler)
+                With RunnerQuery
                     .AddParameter("p_id_opcje", CStr(mvarId))
                     .AddParameter("p_nazwa", mvarNazwa)
                     lvarReader = .ExecuteQuery()
@@ -108,8 +108,8 @@ Public Class clsTrOpcje
         lvarReader = Nothing
 
         If lvarDbHolder.IsOpen Then
-            Dim RunerQuery As New BasicClasses.clsSqlRunner(lvarDbHolder, "queries_tracking", "cls_opcja", 4, ErrorHandler)
-            With RunerQuery
+            Dim RunnerQuery As New BasicClasses.clsSqlRunner(lvarDbHolder, "queries_tracking", "cls_opcja", 4, ErrorHandler)
+            With RunnerQuery
                 .AddParameter("p_id_opcja", CStr(mvarId))
                 lvarReader = .ExecuteQuery()
             End With
@@ -127,8 +127,8 @@ Public Class clsTrOpcje
         lvarReader = Nothing
 
         If lvarDbHolder.IsOpen Then
-            Dim RunerQuery As New BasicClasses.clsSqlRunner(lvarDbHolder, "queries_tracking", "cls_opcja", 5, ErrorHandler)
-            With RunerQuery
+            Dim RunnerQuery As New BasicClasses.clsSqlRunner(lvarDbHolder, "queries_tracking", "cls_opcja", 5, ErrorHandler)
+            With RunnerQuery
                 lvarReader = .ExecuteQuery()
             End With
             If lvarReader.HasRows Then

@@ -53,8 +53,8 @@ Public Class clsTrOpcjePoprawy
 
         ' If the database is closed or no row matches, only Id is set and Nazwa stays Nothing.
         If lvarDbHolder.IsOpen Then
-            Dim RunerQuery As New clsSqlRunner(lvarDbHolder, "queries_tracking", "cls_opcje_poprawy", 1, ErrorHandler)
-            With RunerQuery
+            Dim RunnerQuery As New clsSqlRunner(lvarDbHolder, "queries_tracking", "cls_opcje_poprawy", 1, ErrorHandler)
+            With RunnerQuery
                 .AddParameter("p_id_opcje_poprawy", CStr(mvarId))
                 lvarReader = .ExecuteQuery()
             End With
@@ -75,15 +75,15 @@ Public Class clsTrOpcjePoprawy
 
     Public Sub Save(ByVal lvarDBHolder As clsDataBase, ByRef ErrorHandler As clsErrorHandler)
         Dim lvarReader As OdbcDataReader
-        Dim RunerQuery As clsSqlRunner
+        Dim RunnerQuery As clsSqlRunner
         lvarReader = Nothing
 
         If lvarDBHolder.IsOpen Then
             ' Id -1 selects insert query 2, and the new key is read from its id column. Any other
             ' Id updates through query 3.
             If (mvarId = -1) Then
-                RunerQuery = New clsSqlRunner(lvarDBHolder, "queries_tracking", "cls_opcje_poprawy", 2, ErrorHandler)
-                With RunerQuery
+                RunnerQuery = New clsSqlRunner(lvarDBHolder, "queries_tracking", "cls_opcje_poprawy", 2, ErrorHandler)
+                With RunnerQuery
                     .AddParameter("p_nazwa", mvarNazwa)
                     lvarReader = .ExecuteQuery()
                 End With
@@ -93,8 +93,8 @@ Public Class clsTrOpcjePoprawy
                     Loop
                 End If
             Else
-                RunerQuery = New clsSqlRunner(lvarDBHolder, "queries_tracking", "cls_opcje_poprawy", 3, ErrorHandler)
-                With RunerQuery
+                RunnerQuery = New clsSqlRunner(lvarDBHolder, "queries_tracking", "cls_opcje_poprawy", 3, ErrorHandler)
+                With RunnerQuery
                     .AddParameter("p_id_opcje_poprawy", CStr(mvarId))
                     .AddParameter("p_nazwa", mvarNazwa)
                     lvarReader = .ExecuteQuery()
@@ -112,8 +112,8 @@ Public Class clsTrOpcjePoprawy
         lvarReader = Nothing
 
         If lvarDbHolder.IsOpen Then
-            Dim RunerQuery As New clsSqlRunner(lvarDbHolder, "queries_tracking", "cls_opcje_poprawy", 4, ErrorHandler)
-            With RunerQuery
+            Dim RunnerQuery As New clsSqlRunner(lvarDbHolder, "queries_tracking", "cls_opcje_poprawy", 4, ErrorHandler)
+            With RunnerQuery
                 .AddParameter("p_id_opcje_poprawy", CStr(mvarId))
                 lvarReader = .ExecuteQuery()
             End With
@@ -129,8 +129,8 @@ Public Class clsTrOpcjePoprawy
         lvarReader = Nothing
 
         If lvarDbHolder.IsOpen Then
-            Dim RunerQuery As New clsSqlRunner(lvarDbHolder, "queries_tracking", "cls_opcje_poprawy", 5, ErrorHandler)
-            With RunerQuery
+            Dim RunnerQuery As New clsSqlRunner(lvarDbHolder, "queries_tracking", "cls_opcje_poprawy", 5, ErrorHandler)
+            With RunnerQuery
                 lvarReader = .ExecuteQuery()
             End With
             If lvarReader.HasRows Then

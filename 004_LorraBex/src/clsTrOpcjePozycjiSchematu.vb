@@ -51,8 +51,8 @@ Public Class clsTrOpcjePozycjiSchematu
 
         ' A closed database or an unmatched Id leaves Nazwa as Nothing. Only Id is set.
         If lvarDbHolder.IsOpen Then
-            Dim RunerQuery As New BasicClasses.clsSqlRunner(lvarDbHolder, "queries_tracking", "cls_opcja_pozycji_schematu", 1, ErrorHandler)
-            With RunerQuery
+            Dim RunnerQuery As New BasicClasses.clsSqlRunner(lvarDbHolder, "queries_tracking", "cls_opcja_pozycji_schematu", 1, ErrorHandler)
+            With RunnerQuery
                 .AddParameter("p_id_opcja_pozycji_schematu", CStr(mvarId))
                 lvarReader = .ExecuteQuery()
             End With
@@ -71,15 +71,15 @@ Public Class clsTrOpcjePozycjiSchematu
 #Region "Methods"
     Public Sub Save(ByVal lvarDBHolder As BasicClasses.clsDataBase, ByRef ErrorHandler As BasicClasses.clsErrorHandler)
         Dim lvarReader As Odbc.OdbcDataReader
-        Dim RunerQuery As BasicClasses.clsSqlRunner
+        Dim RunnerQuery As BasicClasses.clsSqlRunner
         lvarReader = Nothing
 
         If lvarDBHolder.IsOpen Then
             ' Query 2 inserts and must return the new key as id. Without a row, Id stays -1 and
             ' another Save inserts again.
             If (mvarId = -1) Then
-                RunerQuery = New BasicClasses.clsSqlRunner(lvarDBHolder, "queries_tracking", "cls_opcja_pozycji_schematu", 2, ErrorHandler)
-                With RunerQuery
+                RunnerQuery = New BasicClasses.clsSqlRunner(lvarDBHolder, "queries_tracking", "cls_opcja_pozycji_schematu", 2, ErrorHandler)
+                With RunnerQuery
                     .AddParameter("p_nazwa", mvarNazwa)
                     lvarReader = .ExecuteQuery()
                 End With
@@ -90,8 +90,8 @@ Public Class clsTrOpcjePozycjiSchematu
                 End If
             Else
                 ' Query 3 overwrites the name of the row with this Id.
-                RunerQuery = New BasicClasses.clsSqlRunner(lvarDBHolder, "queries_tracking", "cls_opcja_pozycji_schematu", 3, ErrorHandler)
-                With RunerQuery
+                RunnerQuery = New BasicClasses.clsSqlRunner(lvarDBHolder, "queries_tracking", "cls_opcja_pozycji_schematu", 3, ErrorHandler)
+                With RunnerQuery
                     .AddParameter("p_id_opcja_pozycji_schematu", CStr(mvarId))
                     .AddParameter("p_nazwa", mvarNazwa)
                     lvarReader = .ExecuteQuery()
@@ -108,8 +108,8 @@ Public Class clsTrOpcjePozycjiSchematu
 
         If lvarDbHolder.IsOpen Then
             ' Delete leaves Id as it was, so a later Save targets the removed key.
-            Dim RunerQuery As New BasicClasses.clsSqlRunner(lvarDbHolder, "queries_tracking", "cls_opcja_pozycji_schematu", 4, ErrorHandler)
-            With RunerQuery
+            Dim RunnerQuery As New BasicClasses.clsSqlRunner(lvarDbHolder, "queries_tracking", "cls_opcja_pozycji_schematu", 4, ErrorHandler)
+            With RunnerQuery
                 .AddParameter("p_id_opcja_pozycji_schematu", CStr(mvarId))
                 lvarReader = .ExecuteQuery()
             End With
@@ -126,8 +126,8 @@ Public Class clsTrOpcjePozycjiSchematu
         lvarReader = Nothing
 
         If lvarDbHolder.IsOpen Then
-            Dim RunerQuery As New BasicClasses.clsSqlRunner(lvarDbHolder, "queries_tracking", "cls_opcja_pozycji_schematu", 5, ErrorHandler)
-            With RunerQuery
+            Dim RunnerQuery As New BasicClasses.clsSqlRunner(lvarDbHolder, "queries_tracking", "cls_opcja_pozycji_schematu", 5, ErrorHandler)
+            With RunnerQuery
                 lvarReader = .ExecuteQuery()
             End With
             If lvarReader.HasRows Then

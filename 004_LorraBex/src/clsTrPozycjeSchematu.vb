@@ -132,14 +132,14 @@ Public Class clsTrPozycjeSchematu
     ''' stored in the text fields by implicit conversion. Id should be -1 unless the row already
     ''' exists, because Save updates for any other value.
     ''' </summary>
-    Public Sub New(ByVal Id As Integer, ByVal SchematId As Integer, ByVal WymiarWejsciowy As Double, ByVal WymiarKoncowy As Double, ByVal PracownikId As String, ByVal PakowanieId As Integer, ByVal Informacje As String, ByVal GrupaMaszynyId As Integer, ByVal OpcjaPozycjiSchematuId As Integer, ByVal StatusId As Integer)
+    Public Sub New(ByVal Id As Integer, ByVal SchematId As Integer, ByVal WymiarWejsciowy As Double, ByVal WymiarKoncowy As Double, ByVal PracownikId As String, ByVal PakowanieId As Integer, ByVal Uwagi As String, ByVal GrupaMaszynyId As Integer, ByVal OpcjaPozycjiSchematuId As Integer, ByVal StatusId As Integer)
         mvarId = Id
         mvarSchematId = SchematId
         mvarWymiarWejsciowy = WymiarWejsciowy
         mvarWymiarKoncowy = WymiarKoncowy
         mvarPracownikId = PracownikId
         mvarPakowanieId = PakowanieId
-        mvarUwagi = Informacje
+        mvarUwagi = Uwagi
         mvarGrupaMaszynyId = GrupaMaszynyId
         mvarOpcjaPozycjiSchematuId = OpcjaPozycjiSchematuId
         mvarStatusId = StatusId

@@ -40,7 +40,7 @@ Public Class clsTrZwickUstawienie
         ' The Id is already set here, but on a closed connection Nazwa stays Nothing, since this
         ' constructor does not call New().
         If Not lvarDbHolder.IsOpen Then
-            'Nie ma połączenia z bazą dancyh
+            'Nie ma połączenia z bazą danych
             Exit Sub
         End If
         Dim lvarSqlRunner As New clsSqlRunner(lvarDbHolder, "queries_tracking", "cls_zwick_ustawienie", 1, ErrorHandler)
@@ -61,7 +61,7 @@ Public Class clsTrZwickUstawienie
         Dim lvarLoader As OdbcDataReader = Nothing
 
         If Not lvarDBHolder.IsOpen Then
-            'Nie ma połączenia z bazą dancyh
+            'Nie ma połączenia z bazą danych
             Exit Sub
         End If
 

@@ -9,7 +9,7 @@ Imports System.Data.OleDb
 Public Class clsUwagiOferty
     Private mvarId As Integer
     Private mvarOfertaId As Integer
-    Private mvarInfomacje As String
+    Private mvarInformacje As String
 
     Public Property Id As Integer
         Get
@@ -29,24 +29,24 @@ Public Class clsUwagiOferty
     End Property
     Public Property Informacje As String
         Get
-            Return mvarInfomacje
+            Return mvarInformacje
         End Get
         Set(ByVal value As String)
-            mvarInfomacje = value
+            mvarInformacje = value
         End Set
     End Property
     Public Sub New()
         ' -1 marks a note not yet saved, and Save inserts when Id is -1.
         mvarId = -1
         mvarOfertaId = -1
-        mvarInfomacje = String.Empty
+        mvarInformacje = String.Empty
     End Sub
     Public Sub New(ByVal Id As Integer,
                    ByVal OfertaId As Integer,
                    ByVal Informacje As String)
         mvarId = Id
         mvarOfertaId = OfertaId
-        mvarInfomacje = Informacje
+        mvarInformacje = Informacje
 
     End Sub
     Public Sub New(ByVal ID As Integer, ByVal lvarDbHolder As clsDataBase, ByRef ErrorHandler As BasicClasses.clsErrorHandler)
@@ -65,7 +65,7 @@ Public Class clsUwagiOferty
                 While lvarReader.Read()
                     mvarOfertaId = IIf(IsDBNull(lvarReader("oferta_id")), -1, lvarReader("oferta_id"))
                     ' A NULL text becomes an empty string, the same as an empty note.
-                    mvarInfomacje = IIf(IsDBNull(lvarReader("informacje")), String.Empty, lvarReader("informacje"))
+                    mvarInformacje = IIf(IsDBNull(lvarReader("informacje")), String.Empty, lvarReader("informacje"))
                 End While
             End If
             lvarReader.Close()
@@ -81,7 +81,7 @@ Public Class clsUwagiOferty
                 lvarRunner = New clsSqlRunner(lvarDBHolder, "queries_oem", "cls_uwagi_oferty", 2, ErrorHandler)
                 With lvarRunner
                     .AddParameter("p_oferta_id", mvarOfertaId)
-                    .AddParameter("p_informacje", mvarInfomacje)
+                    .AddParameter("p_informacje", mvarInformacje)
                     lvarReader = .ExecuteQuery()
                 End With
                 If lvarReader.HasRows Then
@@ -98,7 +98,7 @@ Public Class clsUwagiOferty
                 With lvarRunner
                     .AddParameter("p_id_uwagi_oferty", mvarId)
                     .AddParameter("p_oferta_id", mvarOfertaId)
-                    .AddParameter("p_informacje", mvarInfomacje)
+                    .AddParameter("p_informacje", mvarInformacje)
                     lvarReader = .ExecuteQuery()
                 End With
             End If

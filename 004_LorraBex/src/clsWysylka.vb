@@ -69,28 +69,28 @@ Public Class clsWysylka
         ' The given id is kept even when no row matches. The other fields then keep their type
         ' defaults (0, Nothing, Date.MinValue), not the -1 and empty values set by New().
         mvarID = ID
-        Dim p_data_reader As OdbcDataReader = Nothing
+        Dim lvarDataReader As OdbcDataReader = Nothing
 
         If lvarDbHolder.IsOpen Then
             With New clsSqlRunner(lvarDbHolder, "queries_oem", "cls_wysylka", 1, ErrorHandler)
                 .AddParameter("p_id_wysylka", mvarID)
-                p_data_reader = .ExecuteQuery
+                lvarDataReader = .ExecuteQuery
             End With
 
-            If p_data_reader.HasRows Then
+            If lvarDataReader.HasRows Then
                 ' If several rows come back, the values of the last row win.
-                While p_data_reader.Read
+                While lvarDataReader.Read
 
-                    mvarZlecenieId = IIf(IsDBNull(p_data_reader("zlecenie_id")), -1, p_data_reader("zlecenie_id"))
-                    mvarNumer = IIf(IsDBNull(p_data_reader("numer")), String.Empty, p_data_reader("numer"))
+                    mvarZlecenieId = IIf(IsDBNull(lvarDataReader("zlecenie_id")), -1, lvarDataReader("zlecenie_id"))
+                    mvarNumer = IIf(IsDBNull(lvarDataReader("numer")), String.Empty, lvarDataReader("numer"))
                     ' A null date becomes Nothing, which for Date is Date.MinValue rather than
                     ' today.
-                    mvarDataWysylki = IIf(IsDBNull(p_data_reader("data_wysylki")), Nothing, p_data_reader("data_wysylki"))
-                    mvarPracownikId = IIf(IsDBNull(p_data_reader("pracownik_id")), -1, p_data_reader("pracownik_id"))
+                    mvarDataWysylki = IIf(IsDBNull(lvarDataReader("data_wysylki")), Nothing, lvarDataReader("data_wysylki"))
+                    mvarPracownikId = IIf(IsDBNull(lvarDataReader("pracownik_id")), -1, lvarDataReader("pracownik_id"))
 
                 End While
             End If
-            p_data_reader.Close()
+            lvarDataReader.Close()
         End If
     End Sub
 

@@ -58,26 +58,26 @@ Public Class clsWysylkaOferty
         ' The given id is kept even when no row matches. The other fields then keep their type
         ' defaults (0, Date.MinValue), not -1 and today as in New().
         mvarID = ID
-        Dim p_data_reader As OdbcDataReader = Nothing
+        Dim lvarDataReader As OdbcDataReader = Nothing
 
         If lvarDbHolder.IsOpen Then
             With New clsSqlRunner(lvarDbHolder, "queries_oem", "cls_wysylka_oferty", 1, ErrorHandler)
                 .AddParameter("p_id_wysylka_oferty", mvarID)
-                p_data_reader = .ExecuteQuery
+                lvarDataReader = .ExecuteQuery
             End With
 
-            If p_data_reader.HasRows Then
+            If lvarDataReader.HasRows Then
                 ' If several rows come back, the values of the last row win.
-                While p_data_reader.Read
+                While lvarDataReader.Read
 
-                    mvarOfertaId = IIf(IsDBNull(p_data_reader("oferta_id")), -1, p_data_reader("oferta_id"))
+                    mvarOfertaId = IIf(IsDBNull(lvarDataReader("oferta_id")), -1, lvarDataReader("oferta_id"))
                     ' A null date becomes Date.MinValue, not today.
-                    mvarDataWysylki = IIf(IsDBNull(p_data_reader("data_wysylki")), Nothing, p_data_reader("data_wysylki"))
-                    mvarPracownikId = IIf(IsDBNull(p_data_reader("pracownik_id")), -1, p_data_reader("pracownik_id"))
+                    mvarDataWysylki = IIf(IsDBNull(lvarDataReader("data_wysylki")), Nothing, lvarDataReader("data_wysylki"))
+                    mvarPracownikId = IIf(IsDBNull(lvarDataReader("pracownik_id")), -1, lvarDataReader("pracownik_id"))
 
                 End While
             End If
-            p_data_reader.Close()
+            lvarDataReader.Close()
         End If
     End Sub
 
