@@ -1,5 +1,5 @@
 -- Schema oem: offers, orders, shipments, certificates and the dictionaries they use.
--- Tables, columns and sequences as GalneRia's mappings in 003_GalneRia/src/Mappings/OEM give them
+-- Tables, columns and sequences as GalneRia's mappings in GalneRia/src/Mappings/OEM give them
 -- (a reference without a column name gives <property>_id, a one-to-many key the owning class name
 -- plus _id); LorraBex's cls* classes (not clsTr*) work on the same tables through queries_oem and
 -- add the columns and tables that only they use (marked below). Every generated id takes its

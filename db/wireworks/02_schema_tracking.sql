@@ -1,6 +1,6 @@
 -- Schema tracking: production tracking (orders taken over from oem, production schemes, their
 -- positions, wires, inspections). Tables, columns and sequences as GalneRia's mappings in
--- 003_GalneRia/src/Mappings/Tracking give them; LorraBex's clsTr* classes work on the same tables
+-- GalneRia/src/Mappings/Tracking give them; LorraBex's clsTr* classes work on the same tables
 -- through queries_tracking. Every id takes its default from the sequence that the mapping names,
 -- so NHibernate (nextval before insert) and LorraBex (INSERT ... RETURNING id) share one counter.
 -- Loaded after 01_schema_oem.sql: the references to oem.* need those tables.

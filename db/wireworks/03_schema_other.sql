@@ -1,5 +1,5 @@
 -- Schemas locks, supply_orders and storage, as GalneRia's mappings in
--- 003_GalneRia/src/Mappings/{Locks,SupplyOrders,Storage} give them. Every id takes its default
+-- GalneRia/src/Mappings/{Locks,SupplyOrders,Storage} give them. Every id takes its default
 -- from the sequence that the mapping names. Loaded after 01_schema_oem.sql (references to oem.*).
 
 -- locks: record locks (which table and record, when, by whom)
